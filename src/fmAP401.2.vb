@@ -17,7 +17,7 @@ Partial Public Class fmAP401
         Me.Cursor = Cursors.WaitCursor
         DoEvents()
         With New ToolTip
-          .SetToolTip(lblProgID, UpdateDate)
+          .SetToolTip(lblProgID, App.UpdateDate)
         End With
 
         Me.Text = ""

@@ -365,7 +365,7 @@ errHND:
     For i = 1 To pFG.Rows - 1
       pFG.Row = i
       ' Rows tagged TYPE are group rows, not items, and are not stored.
-      If pFG.RowData(i) = "TYPE" Then GoTo NEXT_I
+      If pFG.RowData(i) & "" = "TYPE" Then GoTo NEXT_I
 
       ' One PRODRPT object is reused for every row. Each field is reassigned here so no value
       ' carries over from the previous row.

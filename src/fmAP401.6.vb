@@ -111,7 +111,7 @@ ERR_PROC:
         End If
         For vi = 1 To fgEdit.Rows - 1
             ' Rows tagged "TYPE" are never hidden.
-            If fgEdit.RowData(vi) = "TYPE" Then GoTo NEXT_1
+            If fgEdit.RowData(vi) & "" = "TYPE" Then GoTo NEXT_1
             vItemName = fgEdit(vi, 1)
             vSQL = "select Remark From MenuItem "
             vSQL = vSQL & " Where ItemName = " & QuotStr(vItemName, False)
