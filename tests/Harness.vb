@@ -40,8 +40,9 @@ Public Module Harness
         Sql("INSERT INTO PRODI (OPDate, ItemName, Qty, PriceType, Remark) VALUES (@p0, '紅豆麵包', 10, '1', ''), (@p0, '菠蘿麵包', 6, '1', ''), (@p0, '菠蘿麵包', 1, '4', '')", CDate(DAY))
         Sql("INSERT INTO ORDERI (OrderDate, OPDate, ItemName, Qty, Price, Amt, DelMark, PriceType, PriceCap, RefKPType, FileDate) VALUES " & _
             "(@p0, @p0, '紅豆麵包', 9, 30, 270, '', '1', 'A', 'P', '2026-12-14 10:15:00'), " & _
-            "(@p0, @p0, '紅豆麵包', 3, 30, 60, '', '1', 'B', 'P', '2026-12-14 17:40:00'), " & _
-            "(@p0, @p0, '菠蘿麵包', 4, 25, 100, '', '1', 'A', 'P', '2026-12-14 11:00:00'), " & _
+            "(@p0, @p0, '紅豆麵包', 3, 30, 90, '', '1', 'B', 'P', '2026-12-14 17:40:00'), " & _
+            "(@p0, @p0, '菠蘿麵包', 3, 25, 75, '', '1', 'A', 'P', '2026-12-14 11:00:00'), " & _
+            "(@p0, @p0, '菠蘿麵包', 1, 15, 15, '', '1', 'C', 'P', '2026-12-14 19:00:00'), " & _
             "(@p0, @p0, '咖啡', 2, 50, 100, '', '1', 'A', '', '2026-12-14 12:00:00')", CDate(DAY))
     End Sub
 
@@ -115,7 +116,8 @@ Public Module Harness
     Public Function GridLines(ByVal fg As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic, Optional ByVal piCols As Integer = 16) As List(Of String)
         Dim v As New List(Of String)
         For r As Integer = 1 To fg.Rows - 1
-            v.Add(String.Join("|", Enumerable.Range(0, piCols).Select(Function(c) CStr(fg(r, c)))))
+            Dim row As Integer = r
+            v.Add(String.Join("|", Enumerable.Range(0, piCols).Select(Function(c) CStr(fg(row, c)))))
         Next
         Return v
     End Function
