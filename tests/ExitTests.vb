@@ -11,7 +11,7 @@ Public Class ExitTests
         For Each f As String In Directory.GetFiles(bin, "*.dll").Concat({Path.Combine(bin, "AP401.exe")})
             File.Copy(f, Path.Combine(dir, Path.GetFileName(f)), True)
         Next
-        File.Copy(Path.Combine(bin, "AP401.Tests.dll.config"), Path.Combine(dir, "AP401.exe.config"), True)
+        File.WriteAllText(Path.Combine(dir, "AP401.exe.config"), File.ReadAllText(Path.Combine(bin, "AP401.exe.config")).Replace("Database=ap401;", "Database=ap401test;"))
         Dim psi As New ProcessStartInfo("mono", "AP401.exe") With {.WorkingDirectory = dir, .UseShellExecute = False}
         Using p As Process = Process.Start(psi)
             Try

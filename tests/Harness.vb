@@ -10,9 +10,11 @@ Public Module Harness
 
     Public Const OPDATE As String = "2026/12/15"
     Public Const DAY As String = "2026/12/14"
+    Public Const CONNECTION As String = "Host=localhost;Database=ap401test;Username=ap401;Password=ap401"
 
     ''' <summary>Empty the tables, set the params and open the main window.</summary>
     Public Function StartForm(Optional ByVal psOPDate As String = OPDATE) As fmAP401
+        Global.AP401.My.MySettings.Default("ConnectionString") = CONNECTION
         If goFC Is Nothing Then Assert.True(InitApp())
         For Each t In {"PARAMS", "PRODRPT", "MENUITEM", "MENUTYPE", "ORDERI", "PRODI", "XXCODE", "MATLIST"}
             Sql("DELETE FROM " & t)
