@@ -52,7 +52,7 @@ Public Module bmBase
     ''' <summary>
     ''' A quoted SQL string literal.
     ''' </summary>
-    Public Function QuotStr(ByVal pvValue As Object, Optional ByVal pbTrim As Boolean = True) As String
+    Public Function QuotStr(ByVal pvValue As Object, Optional ByVal pbFlag As Boolean = True) As String
         Return "'" & Replace(pvValue & "", "'", "''") & "'"
     End Function
 

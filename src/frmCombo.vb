@@ -5,19 +5,12 @@ Option Explicit On
 ''' A drop-down of a record set's rows; the pick is the chosen row's first field.
 ''' </summary>
 Public Class frmCombo
-    Inherits System.Windows.Forms.Form
+    Inherits frmPickBase
 
     Private cboList As New ComboBox With {.Name = "cboList", .DropDownStyle = ComboBoxStyle.DropDownList, .Dock = DockStyle.Top}
-    Private cmdOK As New Button With {.Name = "cmdOK", .Text = "確定", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
-    Private cmdCancel As New Button With {.Name = "cmdCancel", .Text = "取消", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
 
     Public Sub New()
-        Font = New Font(Font.FontFamily, 14)
-        Size = New Size(400, 200)
-        StartPosition = FormStartPosition.CenterScreen
-        Controls.AddRange(New Control() {cboList, cmdOK, cmdCancel})
-        AcceptButton = cmdOK
-        CancelButton = cmdCancel
+        AddContent(14, New Size(400, 200), cboList)
     End Sub
 
     Public Function PickRST(ByVal pRS As FitsRS, ByRef pvValue As Object, ByVal pvDefault As Object, ByVal psTitle As String, ByVal psSep As String) As Boolean

@@ -6,22 +6,15 @@ Option Explicit On
 ''' first two fields.
 ''' </summary>
 Public Class frmSelect
-    Inherits System.Windows.Forms.Form
+    Inherits frmPickBase
 
     Private WithEvents fgList As New C1.Win.C1FlexGrid.Classic.C1FlexGridClassic With {.Name = "fgList", .Dock = DockStyle.Fill}
-    Private cmdOK As New Button With {.Name = "cmdOK", .Text = "確定", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
-    Private cmdCancel As New Button With {.Name = "cmdCancel", .Text = "取消", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
 
     Public PickCode As String = ""
     Public PickDscp As String = ""
 
     Public Sub New()
-        Font = New Font(Font.FontFamily, 12)
-        Size = New Size(800, 500)
-        StartPosition = FormStartPosition.CenterScreen
-        Controls.AddRange(New Control() {fgList, cmdOK, cmdCancel})
-        AcceptButton = cmdOK
-        CancelButton = cmdCancel
+        AddContent(12, New Size(800, 500), fgList)
     End Sub
 
     Public Function PickList(ByVal psSQL As String, ByVal psTitles As String, Optional ByVal psTitle As String = "", Optional ByVal pbFlag As Boolean = False) As Boolean

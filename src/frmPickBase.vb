@@ -1,0 +1,29 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' The frame of the pick dialogs: OK and Cancel at the bottom, the content docked above them.
+''' </summary>
+Public Class frmPickBase
+    Inherits System.Windows.Forms.Form
+
+    Protected cmdOK As New Button With {.Name = "cmdOK", .Text = "確定", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
+    Protected cmdCancel As New Button With {.Name = "cmdCancel", .Text = "取消", .Height = 40, .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
+
+    Public Sub New()
+        StartPosition = FormStartPosition.CenterScreen
+        Controls.AddRange(New Control() {cmdOK, cmdCancel})
+        AcceptButton = cmdOK
+        CancelButton = cmdCancel
+    End Sub
+
+    Protected Sub AddContent(ByVal psFontSize As Single, ByVal pSize As Size, ByVal ParamArray pControls() As Control)
+        Font = New Font(Font.FontFamily, psFontSize)
+        Size = pSize
+        For Each c As Control In pControls
+            Controls.Add(c)
+            c.BringToFront()
+        Next
+    End Sub
+
+End Class
