@@ -74,21 +74,24 @@ Public Module bmBase
     ''' </summary>
     Public Sub ErrorProc(ByVal psProcName As String)
         Dim s As String = psProcName & " Error " & Err.Number & ": " & Err.Description
-        AppendLine(gERRFile, Format(Now, "yyyy/MM/dd HH:mm:ss") & " " & s)
+        AppendLine(gERRFile, s)
         frmMsg.ShowMsg(s, psProcName, False)
     End Sub
 
     Public Sub WriteLog(ByVal psMsg As String)
-        AppendLine(gLOGFile, Format(Now, "yyyy/MM/dd HH:mm:ss") & " " & psMsg)
+        AppendLine(gLOGFile, psMsg)
     End Sub
 
     Public Sub WriteAPLog(ByVal psProgID As String, ByVal psTitle As String, ByVal psMsg As String, Optional ByVal pvFlag As Object = Nothing)
         WriteLog(psProgID & " " & psTitle & ": " & psMsg)
     End Sub
 
+    ''' <summary>
+    ''' Append a line led by the date and time.
+    ''' </summary>
     Private Sub AppendLine(ByVal psFile As String, ByVal psLine As String)
         Directory.CreateDirectory(Path.GetDirectoryName(psFile))
-        File.AppendAllText(psFile, psLine & vbCrLf)
+        File.AppendAllText(psFile, Format(Now, "yyyy/MM/dd HH:mm:ss") & " " & psLine & vbCrLf)
     End Sub
 
     ''' <summary>
