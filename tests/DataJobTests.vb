@@ -3,19 +3,6 @@ Imports System.IO
 ''' <summary>Jobs 3 to 6: calculate, save, query and clear a day.</summary>
 Public Class DataJobTests
 
-    Private Function Calculated() As fmAP401
-        Dim frm As fmAP401 = StartForm()
-        LoadDay()
-        frm.txtProdDate.Text = DAY
-        Click(frm, frm.cmdEXEC)
-        Return frm
-    End Function
-
-    Public Shared Sub SaveDay(ByVal psDate As String)
-        Sql("INSERT INTO PRODRPT (ProdDate, ItemName, Price, BBQty, Qty, ODQty, SaleQty, SaleAmt, PCQty, PCAmt, AdjustQty, Remark) VALUES " & _
-            "(@p0, '紅豆麵包', 30, 2, 10, 0, 12, 360, 0, 0, 0, ''), (@p0, '菠蘿麵包', 25, 0, 6, 1, 4, 90, 1, 25, 1, 'x')", CDate(psDate))
-    End Sub
-
     <Fact>
     Public Sub Calculation_FillsTypeAndItemRowsAndStockTotal()
         Dim frm As fmAP401 = Calculated()
@@ -85,9 +72,7 @@ Public Class DataJobTests
 
     <Fact>
     Public Sub Query_LoadsASavedDateAndCountsRowsThatDoNotBalance()
-        Dim frm As fmAP401 = StartForm()
-        SaveDay(DAY)
-        Answer(Sub() Click(frm, frm.cmdQryProdData), Sub(f) f.DialogResult = DialogResult.OK)
+        Dim frm As fmAP401 = Queried()
         Assert.Equal(DAY, frm.txtProdDate.Text)
         Assert.Equal(2, frm.TabPage.SelectedIndex)
         Assert.Equal({"2026/12/14|紅豆麵包|30|2|10|||||0|12|360|0|0|0|",

@@ -3,21 +3,11 @@ Imports System.IO
 ''' <summary>Jobs 13 to 19 and 21: the work on the rows of 生產庫存明細.</summary>
 Public Class GridJobTests
 
-    Private Function Calculated(Optional ByVal pbWithIdleItem As Boolean = False) As fmAP401
-        Dim frm As fmAP401 = StartForm()
-        LoadDay()
-        If pbWithIdleItem Then Sql("INSERT INTO MENUITEM VALUES ('奶酥麵包', 'A03', 3, 1, 'P', '', '', 20, 'NAS')")
-        frm.txtProdDate.Text = DAY
-        Click(frm, frm.cmdEXEC)
-        Return frm
-    End Function
+    Private Const IDLE_NAS_ITEM As String = "('奶酥麵包', 'A03', 3, 1, 'P', '', '', 20, 'NAS')"
 
     <Fact>
     Public Sub SalesPriceCheck_ListsDifferencesThatBalanceAndJumpsToTheItem()
-        Dim frm As fmAP401 = StartForm()
-        LoadDay()
-        DataJobTests.SaveDay(DAY)
-        Answer(Sub() Click(frm, frm.cmdQryProdData), Sub(f) f.DialogResult = DialogResult.OK)
+        Dim frm As fmAP401 = Queried()
         frm.fgEdit.Row = 1
         Dim s As String = Shown(Sub() Click(frm, frm.cmdProdSaleCheck))(0)
         Assert.Equal({"銷售價差表_20261214", "品名" & vbTab & "價差", "菠蘿麵包" & vbTab & "10"}, s.Split(CChar(vbLf)))
@@ -82,7 +72,7 @@ Public Class GridJobTests
 
     <Fact>
     Public Sub AutoOffShelf_BooksLeftoverStockExceptNASItems()
-        Dim frm As fmAP401 = Calculated(True)
+        Dim frm As fmAP401 = Calculated(IDLE_NAS_ITEM)
         Sql("INSERT INTO PRODI (OPDate, ItemName, Qty, PriceType, Remark) VALUES (@p0, '奶酥麵包', 2, '1', '')", CDate(DAY))
         Click(frm, frm.cmdEXEC)
         Assert.Equal("65", frm.txtPCAmtTotal.Text)
@@ -107,7 +97,7 @@ Public Class GridJobTests
 
     <Fact>
     Public Sub HideItems_HidesEmptyRowsAndTogglesBack()
-        Dim frm As fmAP401 = Calculated(True)
+        Dim frm As fmAP401 = Calculated(IDLE_NAS_ITEM)
         Assert.Empty(Shown(Sub() Click(frm, frm.cmdDispItem)))
         Assert.Equal({False, False, False, True}, Enumerable.Range(1, 4).Select(Function(r) frm.fgEdit.RowHidden(r)).ToArray())
         Assert.Equal("顯示所有品項", frm.cmdDispItem.Text)

@@ -48,6 +48,39 @@ Public Module Harness
             "(@p0, @p0, '咖啡', 2, 50, 100, '', '1', 'A', '', '2026-12-14 12:00:00')", CDate(DAY))
     End Sub
 
+    ''' <summary>The window after 日生產銷存計算 of the day; psItems are more MENUITEM rows.</summary>
+    Public Function Calculated(ParamArray psItems() As String) As fmAP401
+        Dim frm As fmAP401 = StartForm()
+        LoadDay()
+        For Each s As String In psItems
+            Sql("INSERT INTO MENUITEM VALUES " & s)
+        Next
+        frm.txtProdDate.Text = DAY
+        Click(frm, frm.cmdEXEC)
+        Return frm
+    End Function
+
+    ''' <summary>A saved report of the day: one row that balances, one that does not.</summary>
+    Public Sub SaveDay(ByVal psDate As String)
+        Sql("INSERT INTO PRODRPT (ProdDate, ItemName, Price, BBQty, Qty, ODQty, SaleQty, SaleAmt, PCQty, PCAmt, AdjustQty, Remark) VALUES " & _
+            "(@p0, '紅豆麵包', 30, 2, 10, 0, 12, 360, 0, 0, 0, ''), (@p0, '菠蘿麵包', 25, 0, 6, 1, 4, 90, 1, 25, 1, 'x')", CDate(psDate))
+    End Sub
+
+    Public Function SavedDay() As fmAP401
+        Dim frm As fmAP401 = StartForm()
+        LoadDay()
+        SaveDay(DAY)
+        frm.txtProdDate.Text = DAY
+        Return frm
+    End Function
+
+    ''' <summary>The saved day loaded back by 日生產進銷存記錄查詢修改.</summary>
+    Public Function Queried() As fmAP401
+        Dim frm As fmAP401 = SavedDay()
+        Answer(Sub() Click(frm, frm.cmdQryProdData), Sub(f) f.DialogResult = DialogResult.OK)
+        Return frm
+    End Function
+
     ''' <summary>Run pRun; every modal window that opens meanwhile goes to pAnswer, which closes it.</summary>
     Public Sub Answer(ByVal pRun As Action, ByVal pAnswer As Action(Of Form))
         Dim tm As New Timer With {.Interval = 50}

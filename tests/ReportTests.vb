@@ -1,20 +1,6 @@
 ''' <summary>Jobs 7 to 12 and 20: the report previews.</summary>
 Public Class ReportTests
 
-    Private Function SavedDay() As fmAP401
-        Dim frm As fmAP401 = StartForm()
-        LoadDay()
-        DataJobTests.SaveDay(DAY)
-        frm.txtProdDate.Text = DAY
-        Return frm
-    End Function
-
-    Private Function Queried() As fmAP401
-        Dim frm As fmAP401 = SavedDay()
-        Answer(Sub() Click(frm, frm.cmdQryProdData), Sub(f) f.DialogResult = DialogResult.OK)
-        Return frm
-    End Function
-
     <Fact>
     Public Sub DayReport_ListsSavedItemsAndTotals_OrSalesAmountsWhenSet()
         Dim frm As fmAP401 = Queried()
@@ -91,11 +77,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub StockSheet_ListsItemsWithPriceAndStock_AllWhenSet()
-        Dim frm As fmAP401 = StartForm()
-        LoadDay()
-        Sql("INSERT INTO MENUITEM VALUES ('奶酥麵包', 'A03', 3, 1, 'P', '', '', 20, '')")
-        frm.txtProdDate.Text = DAY
-        Click(frm, frm.cmdEXEC)
+        Dim frm As fmAP401 = Calculated("('奶酥麵包', 'A03', 3, 1, 'P', '', '', 20, '')")
         frm.chkPrintStockAll.Checked = False
         Dim s As String = Shown(Sub() Click(frm, frm.cmdPrintStock))(0)
         Assert.Equal({"S01", "庫存盤點表", "庫存日期：2026/12/14", "品項" & vbTab & "單價" & vbTab & "庫存" & vbTab & "實盤", "  -麵包-" & vbTab,
