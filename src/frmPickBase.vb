@@ -24,6 +24,9 @@ Public Class frmPickBase
             Controls.Add(c)
             c.BringToFront()
         Next
+        ' The content comes first in the tab order, so it has the focus when the dialog opens.
+        cmdOK.TabIndex = Controls.Count
+        cmdCancel.TabIndex = Controls.Count + 1
     End Sub
 
 End Class

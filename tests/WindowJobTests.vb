@@ -8,7 +8,7 @@ Public Class WindowJobTests
     Public Sub PickDate_PutsThePickInTheDateBox_CancelKeepsIt()
         Dim frm As fmAP401 = StartForm()
         Answer(Sub() Raise(frm.txtProdDate, "DoubleClick"), Sub(f)
-                                                                 Ctl(Of MonthCalendar)(f, "cal").SetDate(#12/10/2026#)
+                                                                 Ctl(Of DateTimePicker)(f, "dtpDate").Value = #12/10/2026#
                                                                  f.DialogResult = DialogResult.OK
                                                              End Sub)
         Assert.Equal("2026/12/10", frm.txtProdDate.Text)
