@@ -29,4 +29,10 @@ Public Class frmPickBase
         cmdCancel.TabIndex = Controls.Count + 1
     End Sub
 
+    ' The content takes the focus each time the dialog is shown, not only the first time.
+    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+        MyBase.OnVisibleChanged(e)
+        If Visible Then SelectNextControl(cmdCancel, True, True, True, True)
+    End Sub
+
 End Class
