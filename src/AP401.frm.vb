@@ -285,6 +285,7 @@ Loop
 		
 ExitProc: 
 		On Error Resume Next
+		vPrint.Dispose()
 		Exit Sub
 ErrHand: 
 		ErrorProc("PrintPRODRPT")

@@ -298,13 +298,13 @@ errHND:
     End If
 
     fgEdit.TopRow = iFindRow
-
-PROC_EXIT:
-    On Error Resume Next
     ' On success this leaves the cursor on the found row's production quantity cell, ready for
     ' entry.
     fgEdit.Col = FGCOL_PCQty
     fgEdit.Row = iFindRow
+
+PROC_EXIT:
+    On Error Resume Next
 
     Exit Sub
 errHND:

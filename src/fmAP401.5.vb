@@ -30,6 +30,7 @@ Partial Public Class fmAP401
                 ' built.
                 If Not SavePRODRPT(fgEdit, vProdDate) Then
                     vMsg = _T("存檔失敗ProdRPT")
+                    DisplblMsg(lblMsg, vMsg)
                     GoTo ExitHandler
                 End If
                 SetParamValue("ProdDate", vProdDate)
@@ -67,11 +68,11 @@ Partial Public Class fmAP401
                             DisplblMsg(lblMsg, vMsg)
                             WriteAPLog(App.EXEName, _T("重轉DD檔"), vMsg)
                         End If
+                        ' This runs only when DailyTXNbackup succeeded.
+                        vMsg = _T("重轉DD檔完成") & ": " & vProdDate
+                        DisplblMsg(lblMsg, vMsg)
+                        WriteAPLog(App.EXEName, _T("重轉DD檔"), vMsg)
                     End If
-                    ' This runs whether or not DailyTXNbackup succeeded.
-                    vMsg = _T("重轉DD檔完成") & ": " & vProdDate
-                    DisplblMsg(lblMsg, vMsg)
-                    WriteAPLog(App.EXEName, _T("重轉DD檔"), vMsg)
                 End If
 
                 ' Disabling prevents saving the same screen twice; only printing stays available.
@@ -292,6 +293,7 @@ NextRecordSet:
         frm.ShowDialog()
 ExitHandler:
         On Error Resume Next
+        frm.Dispose()
         Exit Sub
 ErrHandler:
         ErrorProc("PrintPRODRPT")

@@ -302,7 +302,7 @@ ERR_PROC:
         End If
 
         vStr = _T("修改日期", "") & vC
-        WriteAPLog(App.EXEName, _T("庫存結算", ""), vMsg, Nothing)
+        WriteAPLog(App.EXEName, _T("庫存結算", ""), vStr, Nothing)
 
         ' Printing runs only after a successful save.
         cmdPrint1.PerformClick()
@@ -433,7 +433,7 @@ EXIT_PROC:
 
 ERR_PROC:
         ErrorProc("fmBK0401_LoadProdRPTdata")
-        Resume Next
+        Resume EXIT_PROC
         Exit Function
     End Function
 

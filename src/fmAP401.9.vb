@@ -217,12 +217,13 @@ ErrHandler:
             .FontSize = 8
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustTop
             .AddTable(sFmt, " ", sHdr, " ", System.Drawing.Color.Yellow, True)
-            ' First section: order lines are grouped by item, production price and selling price,
-            ' and only lines whose selling price differs from the production price are listed.
+            ' First section: order lines are grouped by item, production price, selling price and
+            ' price caption, and only lines whose selling price differs from the production price
+            ' are listed.
             ' Amount = (selling − production price) × summed quantity. For example, 25 vs 30 on 4
             ' units gives −20.
             vSQL = " Select i.itemname , p.price as ProdPrice , "
-            vSQL &= " i.price as OrderPrice , sum( i.qty) as SumQty "
+            vSQL &= " i.price as OrderPrice , i.pricecap , sum( i.qty) as SumQty "
             vSQL &= " From orderi i"
             vSQL &= " right join prodrpt p  on ( i.opdate = p.proddate and i.itemname = p.itemname )"
             vSQL = vSQL & " WHERE i.OPDate = " & goFC.QuotDate(oProdDate)
@@ -232,7 +233,7 @@ ErrHandler:
             vSQL &= " and i.Price > 0 "
             vSQL &= " and i.price <> p.price "
 
-            vSQL &= " Group by i.itemname , p.price , i.price "
+            vSQL &= " Group by i.itemname , p.price , i.price , i.pricecap "
             vSQL &= " order by i.itemname , p.price , i.price "
             rs = goFC.Execute(vSQL, 0)
 
@@ -271,8 +272,8 @@ ErrHandler:
             vSQL &= " left join prodrpt p  on ( i.opdate = p.proddate and i.itemname = p.itemname )"
 
             vSQL = vSQL & " WHERE i.OPDate = " & goFC.QuotDate(oProdDate)
-            ' Keeps priced lines with a non-zero amount, and zero-price lines only when their
-            ' amount is also zero.
+            ' Keeps the sales lines, as the sales column counts them, priced 0 or more: a line with
+            ' an amount, or a zero-price line with none. A priced line with no amount is a gift.
             vSQL &= " and ( (i.Price >= 0 and i.amt <> 0 ) or (i.Price = 0 and i.amt = 0 ) ) "
             vSQL &= " and i.refkptype <> '' "
             vSQL &= " and i.refkptype <> 'NI'"

@@ -55,7 +55,7 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
-    Public Sub Save_RollsBackTheDeleteWhenAnInsertFails()
+    Public Sub Save_RollsBackTheDeleteWhenAnInsertFails_AndSaysWhatFailed()
         Dim frm As fmAP401 = Calculated()
         SaveDay(DAY)
         Sql("ALTER TABLE PRODRPT ADD CONSTRAINT no_second CHECK (ItemName <> '菠蘿麵包' OR SaleQty <> 4 OR Remark <> '')")
@@ -65,8 +65,19 @@ Public Class DataJobTests
         Finally
             Sql("ALTER TABLE PRODRPT DROP CONSTRAINT no_second")
         End Try
+        Assert.Equal("存檔失敗ProdRPT", frm.lblMsg.Text)
         Assert.Equal("x", Sql("SELECT Remark FROM PRODRPT WHERE ItemName = '菠蘿麵包'")("Remark"))
         Assert.Equal("2", Sql("SELECT Count(*) as n FROM PRODRPT WHERE ProdDate = @p0", CDate(DAY))("n"))
+        ' A DD file that can't be written is reported, not followed by the completion message.
+        Dim dd As String = App.Path & "\..\DAT\DD20261214_S01.TXT"
+        If File.Exists(dd) Then File.Delete(dd)
+        Directory.CreateDirectory(dd)
+        Try
+            Click(frm, frm.cmdAddNew)
+        Finally
+            Directory.Delete(dd)
+        End Try
+        Assert.StartsWith("產生日交易資料DD檔失敗", frm.lblMsg.Text)
         frm.Close()
     End Sub
 

@@ -70,7 +70,7 @@ Public Class ReportTests
         Dim frm As fmAP401 = SavedDay()
         Dim s As String = Shown(Sub() Click(frm, frm.cmdPrintPriceDiffAmt))(0)
         Assert.Equal({"產品價差分析表", "庫存日期：2026/12/14", "產品名稱" & vbTab & "原價" & vbTab & "售價" & vbTab & "數量" & vbTab & "金額",
-                      "菠蘿麵包()" & vbTab & "25" & vbTab & "15" & vbTab & "1" & vbTab & "-10", "價差金額:-10",
+                      "菠蘿麵包(C)" & vbTab & "25" & vbTab & "15" & vbTab & "1" & vbTab & "-10", "價差金額:-10",
                       "菠蘿麵包(C)" & vbTab & "25" & vbTab & "15" & vbTab & "1" & vbTab & "-10", "變價金額:-10"}, s.Split(CChar(vbLf)))
         frm.Close()
     End Sub
