@@ -167,7 +167,7 @@ Partial Public Class fmAP401
                         ' pair then appears only once in column 1.
                         myFindName = myItemName & "(" & myPrice & ")"
                         '品項
-                        If fgEdit.FindRow(myFindName, 1, 1) <= 0 Then       '檢查是否已出現
+                        If fgEdit.FindRow(myFindName, 1, FGCOL_ItemName) <= 0 Then       '檢查是否已出現
                             tmpStr = ""
                             tmpStr = tmpStr & pvDate & vbTab                '日期
                             tmpStr = tmpStr & myItemName & "(" & myPrice & ")" & vbTab          '產品
@@ -194,7 +194,7 @@ Partial Public Class fmAP401
 
                 Else 'If myOpenCode
                     '重覆品項
-                    If fgEdit.FindRow(myItemName, 1, 1) > 0 Then
+                    If fgEdit.FindRow(myItemName, 1, FGCOL_ItemName) > 0 Then
                         pMsg = _T("有重覆品項:", "") & myItemName
                     Else
                         myPrice = bmBase.ValFS("" & pQs.Item("Price1"))

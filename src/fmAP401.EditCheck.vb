@@ -23,20 +23,20 @@ Partial Public Class fmAP401
         Dim vQtyCheckOut As Decimal
         Dim pvSaleQty As Decimal
         Dim nCnt As Integer = pvRow
-        vQtyFirst = ValFS(pFG(nCnt, 3))
-        vQtyAdd = ValFS(pFG(nCnt, 4))
-        vQtyMove = ValFS(pFG(nCnt, 5))
-        vQtyMoveOut = ValFS(pFG(nCnt, 6))
-        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, 8))
-        vQtySamples = ValFS(pFG(nCnt, 9))
-        vQtyCheckOut = ValFS(pFG(nCnt, 7))
+        vQtyFirst = ValFS(pFG(nCnt, FGCOL_BBQty))
+        vQtyAdd = ValFS(pFG(nCnt, FGCOL_Qty))
+        vQtyMove = ValFS(pFG(nCnt, FGCOL_InQty))
+        vQtyMoveOut = ValFS(pFG(nCnt, FGCOL_OutQty))
+        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, FGCOL_TQty))
+        vQtySamples = ValFS(pFG(nCnt, FGCOL_ODQty))
+        vQtyCheckOut = ValFS(pFG(nCnt, FGCOL_GQty))
         pvSaleQty = ValFS(pFG(nCnt, FGCOL_SaleQty))
         Dim pvAdjustQty As Decimal = ValFS(pFG(nCnt, FGCOL_AdjustQty))
         ' Counted stock is the running balance from columns 3 to 10 plus the manual adjustment.
         ' For example, opening 10 + added 5 + moved in 0 - moved out 2 - col 8 value 1 - samples 0
         ' - checked out 0 - sold 3 + adjust 1 gives 10. At price 20 the amount is 200.
         Dim pvStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vSaleMM - vQtySamples - vQtyCheckOut - pvSaleQty + pvAdjustQty
-        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, 2))
+        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, FGCOL_Price))
         Dim pvPCAmt As Decimal = pvStockQty * pvPCPrice
         pFG(nCnt, FGCOL_PCQty) = pvStockQty
         pFG(nCnt, FGCOL_PCAmt) = FormatFS(pvPCAmt, gAmtFmt)
@@ -65,13 +65,13 @@ ErrHand:
         Dim vQtyCheckOut As Decimal
         Dim pvSaleQty As Decimal
         Dim nCnt As Integer = pvRow
-        vQtyFirst = ValFS(pFG(nCnt, 3))
-        vQtyAdd = ValFS(pFG(nCnt, 4))
-        vQtyMove = ValFS(pFG(nCnt, 5))
-        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, 8))
-        vQtyMoveOut = ValFS(pFG(nCnt, 6))
-        vQtySamples = ValFS(pFG(nCnt, 9))
-        vQtyCheckOut = ValFS(pFG(nCnt, 7))
+        vQtyFirst = ValFS(pFG(nCnt, FGCOL_BBQty))
+        vQtyAdd = ValFS(pFG(nCnt, FGCOL_Qty))
+        vQtyMove = ValFS(pFG(nCnt, FGCOL_InQty))
+        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, FGCOL_TQty))
+        vQtyMoveOut = ValFS(pFG(nCnt, FGCOL_OutQty))
+        vQtySamples = ValFS(pFG(nCnt, FGCOL_ODQty))
+        vQtyCheckOut = ValFS(pFG(nCnt, FGCOL_GQty))
         pvSaleQty = ValFS(pFG(nCnt, FGCOL_SaleQty))
         ' This is the balance without the adjustment, so that AdjustQty is the gap to the counted
         ' figure. For example, a balance of 9 with 10 counted in column 12 stores 1 in column 14.
@@ -79,7 +79,7 @@ ErrHand:
         Dim pvStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vSaleMM - vQtySamples - vQtyCheckOut - pvSaleQty
         Dim pvPCQty As Decimal = ValFS(pFG(nCnt, FGCOL_PCQty))
         Dim pvAdjustQty As Decimal = pvPCQty - pvStockQty
-        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, 2))
+        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, FGCOL_Price))
         Dim pvPCAmt As Decimal = pvPCQty * pvPCPrice
         pFG(nCnt, FGCOL_AdjustQty) = pvAdjustQty
         pFG(nCnt, FGCOL_PCAmt) = FormatFS(pvPCAmt, gAmtFmt)
@@ -107,7 +107,7 @@ ErrHand:
         Select Case intCol
             ' Only column 12 (counted qty), column 15 (remark) and any column past 15 stay
             ' editable. Columns 13 and 14 are always derived.
-            Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 13, 14
+            Case FGCOL_PRODDate To FGCOL_SaleAmt, FGCOL_PCAmt, FGCOL_AdjustQty
                 e.Cancel = True
         End Select
 
@@ -230,8 +230,8 @@ ErrHand:
             .CurrentY += 200
             '---------------------------------------
             .TableSep = "#;"
-            .TextAlign = CType(0, VSPrinter8Lib.TextAlignSettings)
-            .TextAlign = CType(7, VSPrinter8Lib.TextAlignSettings)
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
             .Paragraph = fmVSP.fvHeader
             '---------------------------------------
             .CurrentY += 200
@@ -287,7 +287,7 @@ ErrHand:
         If nRow < 1 Then GoTo ExitSub
         vItemName = fgProdSaleChk(nRow, 0)
         ' The item is matched by name in column 1 of fgEdit, searching from row 1.
-        nRow = fgEdit.FindRow(vItemName, 1, 1)
+        nRow = fgEdit.FindRow(vItemName, 1, FGCOL_ItemName)
         TabPage.SelectedIndex = 2
         fgEdit.Row = nRow
         '-------------------------
@@ -307,7 +307,7 @@ ErrHand:
         ' The search starts below the current row, so pressing again moves to the next match. The
         ' text is treated as a regular expression.
         st = fgEdit.Row + 1
-        nRow = fgEdit.FindRowRegex(sFind, st, 1, True)
+        nRow = fgEdit.FindRowRegex(sFind, st, FGCOL_ItemName, True)
         fgEdit.Row = nRow
         '-------------------------
 ExitSub:

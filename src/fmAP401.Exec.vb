@@ -56,7 +56,7 @@ errHND:
     '產生庫存資料
     Dim sProdDate As String = txtProdDate.Text
     ' The header cell shows the requested date even when the checks below reject it.
-    fgEdit.Item(0, 1) = sProdDate
+    fgEdit.Item(0, FGCOL_ItemName) = sProdDate
     If sProdDate = "" Then
       s = _T("請指定生產庫存檢查日期", "")
       frmMsg.ShowMsg(s, "", False)
@@ -144,10 +144,10 @@ errHND:
 
     sProdDate = txtProdDate.Text
     ' The item name in column 1 is the only key tying a grid row to PRODI/ORDERI records.
-    sItemName = fgEdit.Item(CInt(oRow), 1)
+    sItemName = fgEdit.Item(CInt(oRow), FGCOL_ItemName)
     Select Case oCol
 
-      Case 4
+      Case FGCOL_Qty
         '數量
         sHeader = _T("序號|批號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期", "")
         sSQL = "SELECT RNo, ProdID, ProdTime,  "
@@ -161,7 +161,7 @@ errHND:
         sSQL = sSQL & "  And PriceType = '1' "
         sSQL = sSQL & " Order BY ProdID, ProdTime, FileDate "
 
-      Case 5
+      Case FGCOL_InQty
         '數量
         sHeader = _T("序號|批號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期", "")
         sSQL = "SELECT RNo, ProdID, ProdTime,  "
@@ -173,7 +173,7 @@ errHND:
         sSQL = sSQL & "   And PriceType = '2' "
         sSQL = sSQL & " Order BY ProdID, ProdTime, FileDate "
 
-      Case 6
+      Case FGCOL_OutQty
         '數量
         sHeader = _T("序號|批號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期", "")
         sSQL = "SELECT RNo, ProdID, ProdTime,  "
@@ -190,7 +190,7 @@ errHND:
         sSQL = sSQL & " Order BY ProdID, ProdTime, FileDate "
 
 
-      Case 7
+      Case FGCOL_GQty
         '數量
         sHeader = "序號|單號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期"
         sSQL = "SELECT RNo, RefCheckNo, OrderTime,  "
@@ -205,7 +205,7 @@ errHND:
         sSQL = sSQL & " Order BY OrderPID, OrderTime, FileDate "
 
 
-      Case 8
+      Case FGCOL_TQty
         '數量
         sHeader = _T("序號|單號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期", "")
         sSQL = "SELECT RNo, RefCheckNo, OrderTime,  "
@@ -219,7 +219,7 @@ errHND:
         sSQL = sSQL & " Order BY OrderPID, OrderTime, FileDate "
 
 
-      Case 9
+      Case FGCOL_ODQty
         '數量
         sHeader = _T("序號|批號|時間|項目名稱|數量|價別||備註|類別|POSID|建檔日期|修改日期", "")
         sSQL = "SELECT RNo, ProdID, ProdTime,  "
@@ -286,7 +286,7 @@ errHND:
     Dim sItemName As String = ""
     Dim iFindRow As Integer
     sItemName = myRS.Item("ItemName") & ""
-    iFindRow = fgEdit.FindRow(sItemName, 1, 1)
+    iFindRow = fgEdit.FindRow(sItemName, 1, FGCOL_ItemName)
     If iFindRow < 0 Then
       s = _T("找不到產品資料. ", "")
       s = s & vbCrLf & _T("  代碼:", "")
@@ -370,15 +370,15 @@ errHND:
       ' One PRODRPT object is reused for every row. Each field is reassigned here so no value
       ' carries over from the previous row.
       rPR.ProdDate = pvDate
-      rPR.ItemName = pFG.Item(i, 1)
-      rPR.Price = ValFS(pFG.Item(i, 2))
-      rPR.BBQty = ValFS(pFG.Item(i, 3))
-      rPR.Qty = ValFS(pFG.Item(i, 4))
-      rPR.InQty = ValFS(pFG.Item(i, 5))
-      rPR.OutQty = ValFS(pFG.Item(i, 6))
-      rPR.GQty = ValFS(pFG.Item(i, 7))
-      rPR.TQty = ValFS(pFG.Item(i, 8))
-      rPR.ODQty = ValFS(pFG.Item(i, 9))
+      rPR.ItemName = pFG.Item(i, FGCOL_ItemName)
+      rPR.Price = ValFS(pFG.Item(i, FGCOL_Price))
+      rPR.BBQty = ValFS(pFG.Item(i, FGCOL_BBQty))
+      rPR.Qty = ValFS(pFG.Item(i, FGCOL_Qty))
+      rPR.InQty = ValFS(pFG.Item(i, FGCOL_InQty))
+      rPR.OutQty = ValFS(pFG.Item(i, FGCOL_OutQty))
+      rPR.GQty = ValFS(pFG.Item(i, FGCOL_GQty))
+      rPR.TQty = ValFS(pFG.Item(i, FGCOL_TQty))
+      rPR.ODQty = ValFS(pFG.Item(i, FGCOL_ODQty))
       rPR.SaleQty = ValFS(pFG.Item(i, FGCOL_SaleQty))
       rPR.PCQty = ValFS(pFG.Item(i, FGCOL_PCQty))
       rPR.SaleAmt = ValFS(Format(pFG.Item(i, FGCOL_SaleAmt), ""))

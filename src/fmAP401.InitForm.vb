@@ -93,8 +93,8 @@ Partial Public Class fmAP401
         ' 11, closing stock 12, its amount 13, count difference 14.
         sTitle = _T("生產日期|項目名稱|>單價|>上期|>生 產|>轉入|>轉出|>贈送|>試吃|>報廢|>銷售|>金額|>庫 存|>金額|>盤差|<備註說明")
         FGSetHeader(fgEdit, sTitle)
-        fgEdit.ColWidth(1) = 300
-        fgEdit.ColHidden(0) = True
+        fgEdit.ColWidth(FGCOL_ItemName) = 300
+        fgEdit.ColHidden(FGCOL_PRODDate) = True
         fgEdit.ColHidden(FGCOL_SaleAmt) = True
         fgEdit.ExtendLastCol = True
         fgEdit.FocusRect = C1.Win.C1FlexGrid.FocusRectEnum.Solid
@@ -102,7 +102,7 @@ Partial Public Class fmAP401
         fgEdit.TabBehavior = 1
         ' Only header row 0 is centred across all columns.
         fgEdit.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpAlignment, 0, 0, 0, fgEdit.Cols - 1) = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        fgEdit.ColHidden(0) = True
+        fgEdit.ColHidden(FGCOL_PRODDate) = True
         fgEdit.ColFormat(FGCOL_PCAmt) = gAmtFmt
         ' Columns 0 and 1 stay fixed while scrolling. Column 0 is hidden, so only the item name
         ' shows.
@@ -110,18 +110,18 @@ Partial Public Class fmAP401
         ' Columns 2 to 14 are typed Decimal so they hold numbers. Column 15, the note, is left
         ' untyped.
         fgEdit.ColDataType(FGCOL_AdjustQty) = GetType(Decimal)
-        fgEdit.ColDataType(3) = GetType(Decimal)
-        fgEdit.ColDataType(7) = GetType(Decimal)
-        fgEdit.ColDataType(5) = GetType(Decimal)
-        fgEdit.ColDataType(9) = GetType(Decimal)
-        fgEdit.ColDataType(6) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_BBQty) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_GQty) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_InQty) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_ODQty) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_OutQty) = GetType(Decimal)
         fgEdit.ColDataType(FGCOL_PCAmt) = GetType(Decimal)
         fgEdit.ColDataType(FGCOL_PCQty) = GetType(Decimal)
-        fgEdit.ColDataType(2) = GetType(Decimal)
-        fgEdit.ColDataType(4) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_Price) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_Qty) = GetType(Decimal)
         fgEdit.ColDataType(FGCOL_SaleAmt) = GetType(Decimal)
         fgEdit.ColDataType(FGCOL_SaleQty) = GetType(Decimal)
-        fgEdit.ColDataType(8) = GetType(Decimal)
+        fgEdit.ColDataType(FGCOL_TQty) = GetType(Decimal)
         If gvCustApp = "SELVELOR" Then cmdPrintAdjust.Visible = False
         ' Tab pages 1, 2 and 4 are hidden. Pages 0 and 3 stay visible.
         TabPage.TabPages(1).TabVisible = False

@@ -345,20 +345,20 @@ ErrHandler:
         ' Quantity and amount columns recalculate their row first, then the grid total, since the
         ' total depends on the row values. Column 12 recalculates the adjust quantity instead.
         Select Case e.Col
-            Case 3, 4, 5, 6
+            Case FGCOL_BBQty, FGCOL_Qty, FGCOL_InQty, FGCOL_OutQty
                 CalcPCQtyAmt(fgEdit, e.Row)
                 CalcPCAmtTotal(fgEdit)
-            Case 7, 9, 10
+            Case FGCOL_GQty, FGCOL_ODQty, FGCOL_SaleQty
                 CalcPCQtyAmt(fgEdit, e.Row)
                 CalcPCAmtTotal(fgEdit)
-            Case 12
+            Case FGCOL_PCQty
                 CalcAdjustQty(fgEdit, e.Row)
                 CalcPCAmtTotal(fgEdit)
             ' Column 11, and any column not listed, skips recalculation and leaves the buttons
             ' unchanged.
-            Case 11
+            Case FGCOL_SaleAmt
                 GoTo ErrHandler1
-            Case 8
+            Case FGCOL_TQty
                 CalcPCQtyAmt(fgEdit, e.Row)
                 CalcPCAmtTotal(fgEdit)
             Case Else

@@ -318,8 +318,8 @@ ErrHand:
 		' Row 0 is the header row.
 		For vRow = 1 To fgEdit.Rows - 1
 			fgEdit.Row = vRow
-			vName = fgEdit(vRow, 1)
-			vToday = ValFS(CStr(fgEdit(vRow, 9)))
+			vName = fgEdit(vRow, FGCOL_ItemName)
+			vToday = ValFS(CStr(fgEdit(vRow, FGCOL_ODQty)))
 			vTTQty = ValFS(CStr(fgEdit(vRow, FGCOL_PCQty)))
 			vAmt = ValFS(CStr(fgEdit(vRow, FGCOL_PCAmt)))
 			vSQL = "select Remark, ItemType From MenuItem "
@@ -346,7 +346,7 @@ ErrHand:
 			If vTTQty < 0 Then '多出的不會下架
 				fgEdit(vRow, FGCOL_AdjustQty) = vTTQty * -1 '盤差數為-1*多出的部份!
 			Else
-				fgEdit(vRow, 9) = vTTQty + vToday '將不同的部份加入到銷售數
+				fgEdit(vRow, FGCOL_ODQty) = vTTQty + vToday '將不同的部份加入到銷售數
 			End If
             ' In both cases the remaining stock and its value end up at zero.
             fgEdit(vRow, FGCOL_PCQty) = 0

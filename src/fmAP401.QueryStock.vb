@@ -30,15 +30,15 @@ Partial Public Class fmAP401
         ' Row 0 is the header, so data starts at row 1.
         For vi = 1 To fgEdit.Rows - 1
             vPCQty = ValFS(fgEdit(vi, FGCOL_PCQty))
-            vItemName = fgEdit(vi, 1)
+            vItemName = fgEdit(vi, FGCOL_ItemName)
             vRemark = fgEdit(vi, FGCOL_Remark)
 
-            vBQty = ValFS(fgEdit(vi, 3))
-            vInQty = ValFS(fgEdit(vi, 4))
-            vOutQty = ValFS(fgEdit(vi, 5))
-            vODQty = ValFS(fgEdit(vi, 6))
-            vGQty = ValFS(fgEdit(vi, 7))
-            vTQty = ValFS(fgEdit(vi, 8))
+            vBQty = ValFS(fgEdit(vi, FGCOL_BBQty))
+            vInQty = ValFS(fgEdit(vi, FGCOL_Qty))
+            vOutQty = ValFS(fgEdit(vi, FGCOL_InQty))
+            vODQty = ValFS(fgEdit(vi, FGCOL_OutQty))
+            vGQty = ValFS(fgEdit(vi, FGCOL_GQty))
+            vTQty = ValFS(fgEdit(vi, FGCOL_TQty))
             vSaleQty = ValFS(fgEdit(vi, FGCOL_SaleQty))
             vAdjustQty = ValFS(fgEdit(vi, FGCOL_AdjustQty))
 
@@ -112,15 +112,15 @@ ERR_PROC:
         For vi = 1 To fgEdit.Rows - 1
             ' Rows tagged "TYPE" are never hidden.
             If fgEdit.RowData(vi) & "" = "TYPE" Then GoTo NEXT_1
-            vItemName = fgEdit(vi, 1)
+            vItemName = fgEdit(vi, FGCOL_ItemName)
             vSQL = "select Remark From MenuItem "
             vSQL = vSQL & " Where ItemName = " & QuotStr(vItemName, False)
             rsTemp = goFC.Execute(vSQL, 0)
             vRemark = ValFS(fgEdit(vi, FGCOL_PCQty))
             vHideQty = False
             ' A row can be hidden only when columns 12, 4, 3 and 5 are all zero.
-            If vRemark = 0 And ValFS(fgEdit(vi, 4)) = 0 Then
-                If ValFS(fgEdit(vi, 3)) = 0 And ValFS(fgEdit(vi, 5)) = 0 Then
+            If vRemark = 0 And ValFS(fgEdit(vi, FGCOL_Qty)) = 0 Then
+                If ValFS(fgEdit(vi, FGCOL_BBQty)) = 0 And ValFS(fgEdit(vi, FGCOL_InQty)) = 0 Then
                     vHideQty = True
                 End If
             End If
@@ -228,11 +228,11 @@ ERR_PROC:
             .AddTable(vTopics, "", vTopicsP, "", Color.Yellow, True)
             frmVSPBlank.AddFGLine(vTopicsP)
             For vi = 1 To fgEdit.Rows - 1
-                vItemName = fgEdit(vi, 1)
-                vBBQty = ValFS(fgEdit(vi, 3))
+                vItemName = fgEdit(vi, FGCOL_ItemName)
+                vBBQty = ValFS(fgEdit(vi, FGCOL_BBQty))
                 vSaleQty = ValFS(fgEdit(vi, FGCOL_SaleQty))
                 vPCQty = ValFS(fgEdit(vi, FGCOL_PCQty))
-                vQty = ValFS(fgEdit(vi, 2))
+                vQty = ValFS(fgEdit(vi, FGCOL_Price))
                 ' When print-all is unchecked, rows whose columns 12, 10 and 3 are all zero are
                 ' left off the sheet.
                 If chkPrintStockAll.Checked Then
@@ -369,7 +369,7 @@ ERR_PROC:
         cmdAddNew.Enabled = False
         cmdPrint.Visible = True
         fgEdit.Editable = C1.Win.C1FlexGrid.Classic.EditableSettings.flexEDKbdMouse
-        fgEdit(0, 1) = txtProdDate.Text
+        fgEdit(0, FGCOL_ItemName) = txtProdDate.Text
 EXIT_PROC:
         On Error Resume Next
         Exit Sub
@@ -403,13 +403,13 @@ ERR_PROC:
         Call CalcPCAmtTotal(pFG)
         vRCount = 0
         For vc = 1 To pFG.Rows - 1
-            vBQTy = ValFS(pFG(vc, 3))
-            vWPrice = ValFS(pFG(vc, 4))
-            vIQty = ValFS(pFG(vc, 5))
-            vOQty = ValFS(pFG(vc, 6))
-            vODQty = ValFS(pFG(vc, 8))
-            vTQty = ValFS(pFG(vc, 9))
-            vGQty = ValFS(pFG(vc, 7))
+            vBQTy = ValFS(pFG(vc, FGCOL_BBQty))
+            vWPrice = ValFS(pFG(vc, FGCOL_Qty))
+            vIQty = ValFS(pFG(vc, FGCOL_InQty))
+            vOQty = ValFS(pFG(vc, FGCOL_OutQty))
+            vODQty = ValFS(pFG(vc, FGCOL_TQty))
+            vTQty = ValFS(pFG(vc, FGCOL_ODQty))
+            vGQty = ValFS(pFG(vc, FGCOL_GQty))
             vSQty = ValFS(pFG(vc, FGCOL_SaleQty))
             vPCQty = ValFS(pFG(vc, FGCOL_PCQty))
             vAdjQty = ValFS(pFG(vc, FGCOL_AdjustQty))

@@ -175,12 +175,12 @@ ErrHandler:
             .CurrentY = .CurrentY + 200
             ' "#" separates columns and ";" ends a row, so no field may contain either character.
             .TableSep = "#;"
-            .TextAlign = 0
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taLeftTop
             .Paragraph = _T("  生產日期: ") & pvSCDate
             ' Each line sent to the printer is also passed to AddFGLine, so the two stay in step.
             frm.AddFGLine(_T("  生產日期: ") & pvSCDate)
             .CurrentY = .CurrentY + 200
-            .TextAlign = 7
+            .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
             ' Thirteen column widths; every row below must have exactly thirteen fields in title
             ' order.
             vFontL = "<2100#>800#>800#>650#>650#>650#>650#>650#>800#>700#>800#>700#1;"

@@ -7,7 +7,6 @@ Imports System.Windows.Forms
 
 Namespace VSPrinter8Lib
 
-    ' Callers assign taLeftTop and taJustBottom as the numbers 0 and 7.
     Public Enum TextAlignSettings
         taLeftTop = 0
         taCenterTop = 1
