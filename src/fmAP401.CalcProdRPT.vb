@@ -19,8 +19,8 @@ Partial Public Class fmAP401
         Dim myItemName As Object, myOpenCode As Object, mySumQty As Object, mySumAmt As Object, myPrice As Object
         Dim myPriceType As Object, myProdRemark As Object
         Dim myDelMark As Object, myKPType As Object, myRemark As Object
-        Dim myInitStock As Object, myInStock As Object, mySaleStock As Object, myAdjuStock As Object, myOverStock As Object
-        Dim myMenuStock As Object, myStudyStock As Object, myGifitStock As Object
+        Dim myInitStock As Object, myProdStock As Object, myTransInStock As Object, myAdjustStock As Object, myTasteStock As Object
+        Dim myScrapStock As Object, myTransOutStock As Object, myGiftStock As Object
         Dim myTypeNo As Object, myOldTypeNo As Object, myTypeName As Object
 
         Dim myRealSaleStock As Object, myRealSaleAmt As Object, myActualStock As Object
@@ -202,19 +202,16 @@ Partial Public Class fmAP401
 
                         ' All counters restart at zero for each item, because they accumulate
                         ' across the query loops below.
-                        myGifitStock = 0
-                        myOverStock = 0
-                        myMenuStock = 0
-                        myInStock = 0
-                        mySaleStock = 0
-                        myStudyStock = 0
-                        myOverStock = 0
-                        myMenuStock = 0
-                        myGifitStock = 0
+                        myGiftStock = 0
+                        myTasteStock = 0
+                        myScrapStock = 0
+                        myProdStock = 0
+                        myTransInStock = 0
+                        myTransOutStock = 0
                         myRealSaleStock = 0 'SUM ORDERI
                         myActualStock = 0   '實際庫存
                         myPCAmt = 0
-                        myAdjuStock = 0     'ADJUSTQTY 調整數量
+                        myAdjustStock = 0     'ADJUSTQTY 調整數量
                         myRealSaleAmt = 0   '銷貨金額
 
                         mySQL = "SELECT PCQty "
@@ -230,7 +227,7 @@ Partial Public Class fmAP401
                             myInitStock = bmBase.ValFS("" & pQs2.Item("PCQty"))
                         End If
 
-                        myAdjuStock = 0     'ADJUSTQTY 調整數量
+                        myAdjustStock = 0     'ADJUSTQTY 調整數量
                         mySQL = "SELECT AdjustQty, Remark "
                         mySQL = mySQL & " From PRODRPT"
                         mySQL = mySQL & " WHERE ProdDate = " & FitsDB.goFC.QuotDate(pvDate)
@@ -239,7 +236,7 @@ Partial Public Class fmAP401
                         ' A ProdRPT row for pvDate replaces the menu remark and supplies the
                         ' adjustment.
                         If pQs2.EOF = False Then
-                            myAdjuStock = bmBase.ValFS("" & pQs2.Item("AdjustQty"))
+                            myAdjustStock = bmBase.ValFS("" & pQs2.Item("AdjustQty"))
                             myRemark = "" & pQs2.Item("Remark")
                         End If
 
@@ -258,29 +255,29 @@ Partial Public Class fmAP401
                             ' ignored.
                             Select Case myPriceType
                                 Case "1"        '正常生產
-                                    myInStock = myInStock + mySumQty
+                                    myProdStock = myProdStock + mySumQty
 
                                 Case "2"        '生產加量
-                                    mySaleStock = mySaleStock + mySumQty
+                                    myTransInStock = myTransInStock + mySumQty
 
                                 Case "3"        '生產折扣
                                     Select Case myProdRemark
                                         Case "t", "T"
-                                            myOverStock = myOverStock + mySumQty
+                                            myTasteStock = myTasteStock + mySumQty
 
                                         Case "s", "S"
-                                            myMenuStock = myMenuStock + mySumQty
+                                            myScrapStock = myScrapStock + mySumQty
 
                                         Case Else
-                                            myStudyStock = myStudyStock + mySumQty
+                                            myTransOutStock = myTransOutStock + mySumQty
 
                                     End Select
 
                                 Case "4"        '贈品：生產庫存內
-                                    myMenuStock = myMenuStock + mySumQty
+                                    myScrapStock = myScrapStock + mySumQty
 
                                 Case "5"        '其它
-                                    myMenuStock = myMenuStock + mySumQty
+                                    myScrapStock = myScrapStock + mySumQty
                             End Select
                             myEvents.MoveNext()
                         Loop
@@ -298,23 +295,23 @@ Partial Public Class fmAP401
                             mySumAmt = bmBase.ValFS("" & pQs1.Item("SumAmt"))       '銷貨金額
                             myPrice1 = bmBase.ValFS("" & pQs1.Item("Price"))
                             myDelMark = "" & pQs1.Item("DelMark")
-                            ' Sales lines are split by DelMark. F counts as a gift, T as over
-                            ' stock and S as menu stock. Everything else counts as a sale.
+                            ' Sales lines are split by DelMark. F counts as a gift, T as tasting
+                            ' and S as scrap. Everything else counts as a sale.
                             Select Case myDelMark
                                 Case "f", "F"
-                                    myGifitStock = myGifitStock + mySumQty
+                                    myGiftStock = myGiftStock + mySumQty
 
                                 Case "t", "T"
-                                    myOverStock = myOverStock + mySumQty
+                                    myTasteStock = myTasteStock + mySumQty
 
                                 Case "s", "S"
-                                    myMenuStock = myMenuStock + mySumQty
+                                    myScrapStock = myScrapStock + mySumQty
 
                                 Case Else
                                     ' A line with a price but zero amount, e.g. price 50 and
                                     ' amount 0, counts as a gift and not as a sale.
                                     If myPrice1 > 0 And mySumAmt = 0 Then       '免費贈品不列入銷貨
-                                        myGifitStock = myGifitStock + mySumQty
+                                        myGiftStock = myGiftStock + mySumQty
                                     Else
                                         myRealSaleStock = myRealSaleStock + mySumQty
                                         myRealSaleAmt = myRealSaleAmt + mySumAmt
@@ -329,25 +326,25 @@ Partial Public Class fmAP401
                                 ' Production is derived from use here. Substituted into the
                                 ' actual-stock formula, this always leaves actual = opening +
                                 ' adjustment.
-                                myInStock = myOverStock + myGifitStock + myRealSaleStock + myMenuStock + myStudyStock - mySaleStock
+                                myProdStock = myTasteStock + myGiftStock + myRealSaleStock + myScrapStock + myTransOutStock - myTransInStock
                         End Select
 
                         If gvCustApp = "SELVELOR" Then
                             If myItemName = _T("蛋糕加價", "") Then     '蛋糕加價
-                                ' For this item the result is actual = opening + adjustment - over
-                                ' - menu - gift.
-                                myInStock = myRealSaleStock + myStudyStock - mySaleStock
+                                ' For this item the result is actual = opening + adjustment - tasting
+                                ' - scrap - gift.
+                                myProdStock = myRealSaleStock + myTransOutStock - myTransInStock
                             End If
                         End If
 
                         ' Example: 10 + 20 + 5 - 1 - 2 - 3 - 1 - 15 + 0 = 13.
-                        myActualStock = myInitStock + myInStock + mySaleStock - myStudyStock - myOverStock - myMenuStock - myGifitStock - myRealSaleStock + myAdjuStock
+                        myActualStock = myInitStock + myProdStock + myTransInStock - myTransOutStock - myTasteStock - myScrapStock - myGiftStock - myRealSaleStock + myAdjustStock
                         '如為負數 調整
                         If myActualStock < 0 Then
                             ' A negative result goes into the adjustment column so the row
                             ' balances. For example, actual -4 with adjustment 2 becomes
                             ' adjustment 6 and actual 0.
-                            myAdjuStock = myAdjuStock + (myActualStock * -1)
+                            myAdjustStock = myAdjustStock + (myActualStock * -1)
                             myActualStock = 0
                         End If
 
@@ -357,14 +354,14 @@ Partial Public Class fmAP401
                         ' Zero values are shown blank. These variables hold strings after this
                         ' point, so all arithmetic must stay above.
                         If myInitStock = 0 Then myInitStock = ""
-                        If myInStock = 0 Then myInStock = ""
-                        If mySaleStock = 0 Then mySaleStock = ""
-                        If myStudyStock = 0 Then myStudyStock = ""
-                        If myOverStock = 0 Then myOverStock = ""
-                        If myMenuStock = 0 Then myMenuStock = ""
-                        If myGifitStock = 0 Then myGifitStock = ""
+                        If myProdStock = 0 Then myProdStock = ""
+                        If myTransInStock = 0 Then myTransInStock = ""
+                        If myTransOutStock = 0 Then myTransOutStock = ""
+                        If myTasteStock = 0 Then myTasteStock = ""
+                        If myScrapStock = 0 Then myScrapStock = ""
+                        If myGiftStock = 0 Then myGiftStock = ""
                         If myRealSaleStock = 0 Then myRealSaleStock = ""
-                        If myAdjuStock = 0 Then myAdjuStock = ""
+                        If myAdjustStock = 0 Then myAdjustStock = ""
 
 
                         '品項
@@ -373,17 +370,17 @@ Partial Public Class fmAP401
                         tmpStr = tmpStr & myItemName & vbTab          '產品
                         tmpStr = tmpStr & myPrice & vbTab                '單價
                         tmpStr = tmpStr & myInitStock & vbTab                '初
-                        tmpStr = tmpStr & myInStock & vbTab
-                        tmpStr = tmpStr & mySaleStock & vbTab
-                        tmpStr = tmpStr & myStudyStock & vbTab
-                        tmpStr = tmpStr & myGifitStock & vbTab
-                        tmpStr = tmpStr & myOverStock & vbTab
-                        tmpStr = tmpStr & myMenuStock & vbTab
+                        tmpStr = tmpStr & myProdStock & vbTab
+                        tmpStr = tmpStr & myTransInStock & vbTab
+                        tmpStr = tmpStr & myTransOutStock & vbTab
+                        tmpStr = tmpStr & myGiftStock & vbTab
+                        tmpStr = tmpStr & myTasteStock & vbTab
+                        tmpStr = tmpStr & myScrapStock & vbTab
                         tmpStr = tmpStr & myRealSaleStock & vbTab
                         tmpStr = tmpStr & myRealSaleAmt & vbTab
                         tmpStr = tmpStr & myActualStock & vbTab
                         tmpStr = tmpStr & myPCAmt & vbTab
-                        tmpStr = tmpStr & myAdjuStock & vbTab        '調整
+                        tmpStr = tmpStr & myAdjustStock & vbTab        '調整
                         tmpStr = tmpStr & myRemark                '備註
                         fgEdit.AddItem(tmpStr)
                         fgEdit.RowData(fgEdit.Rows - 1) = myPrice
