@@ -19,27 +19,26 @@ Partial Public Class fmAP401
         Dim vQtyAdd As Decimal
         Dim vQtyMove As Decimal
         Dim vQtyMoveOut As Decimal
-        Dim vQtySamples As Decimal
-        Dim vQtyCheckOut As Decimal
-        Dim pvSaleQty As Decimal
-        Dim nCnt As Integer = pvRow
-        vQtyFirst = ValFS(pFG(nCnt, FGCOL_BBQty))
-        vQtyAdd = ValFS(pFG(nCnt, FGCOL_Qty))
-        vQtyMove = ValFS(pFG(nCnt, FGCOL_InQty))
-        vQtyMoveOut = ValFS(pFG(nCnt, FGCOL_OutQty))
-        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, FGCOL_TQty))
-        vQtySamples = ValFS(pFG(nCnt, FGCOL_ODQty))
-        vQtyCheckOut = ValFS(pFG(nCnt, FGCOL_GQty))
-        pvSaleQty = ValFS(pFG(nCnt, FGCOL_SaleQty))
-        Dim pvAdjustQty As Decimal = ValFS(pFG(nCnt, FGCOL_AdjustQty))
+        Dim vQtyScrap As Decimal
+        Dim vQtyGift As Decimal
+        Dim vSaleQty As Decimal
+        vQtyFirst = ValFS(pFG(pvRow, FGCOL_BBQty))
+        vQtyAdd = ValFS(pFG(pvRow, FGCOL_Qty))
+        vQtyMove = ValFS(pFG(pvRow, FGCOL_InQty))
+        vQtyMoveOut = ValFS(pFG(pvRow, FGCOL_OutQty))
+        Dim vQtyTaste As Decimal = ValFS(pFG(pvRow, FGCOL_TQty))
+        vQtyScrap = ValFS(pFG(pvRow, FGCOL_ODQty))
+        vQtyGift = ValFS(pFG(pvRow, FGCOL_GQty))
+        vSaleQty = ValFS(pFG(pvRow, FGCOL_SaleQty))
+        Dim vAdjustQty As Decimal = ValFS(pFG(pvRow, FGCOL_AdjustQty))
         ' Counted stock is the running balance from columns 3 to 10 plus the manual adjustment.
-        ' For example, opening 10 + added 5 + moved in 0 - moved out 2 - col 8 value 1 - samples 0
-        ' - checked out 0 - sold 3 + adjust 1 gives 10. At price 20 the amount is 200.
-        Dim pvStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vSaleMM - vQtySamples - vQtyCheckOut - pvSaleQty + pvAdjustQty
-        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, FGCOL_Price))
-        Dim pvPCAmt As Decimal = pvStockQty * pvPCPrice
-        pFG(nCnt, FGCOL_PCQty) = pvStockQty
-        pFG(nCnt, FGCOL_PCAmt) = FormatFS(pvPCAmt, gAmtFmt)
+        ' For example, opening 10 + added 5 + moved in 0 - moved out 2 - tasting 1 - scrap 0
+        ' - gifts 0 - sold 3 + adjust 1 gives 10. At price 20 the amount is 200.
+        Dim vStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vQtyTaste - vQtyScrap - vQtyGift - vSaleQty + vAdjustQty
+        Dim vPCPrice As Decimal = ValFS(pFG(pvRow, FGCOL_Price))
+        Dim vPCAmt As Decimal = vStockQty * vPCPrice
+        pFG(pvRow, FGCOL_PCQty) = vStockQty
+        pFG(pvRow, FGCOL_PCAmt) = FormatFS(vPCAmt, gAmtFmt)
 ExitSub:
         On Error Resume Next
         Exit Sub
@@ -61,36 +60,35 @@ ErrHand:
         Dim vQtyAdd As Decimal
         Dim vQtyMove As Decimal
         Dim vQtyMoveOut As Decimal
-        Dim vQtySamples As Decimal
-        Dim vQtyCheckOut As Decimal
-        Dim pvSaleQty As Decimal
-        Dim nCnt As Integer = pvRow
-        vQtyFirst = ValFS(pFG(nCnt, FGCOL_BBQty))
-        vQtyAdd = ValFS(pFG(nCnt, FGCOL_Qty))
-        vQtyMove = ValFS(pFG(nCnt, FGCOL_InQty))
-        Dim vSaleMM As Decimal = ValFS(pFG(nCnt, FGCOL_TQty))
-        vQtyMoveOut = ValFS(pFG(nCnt, FGCOL_OutQty))
-        vQtySamples = ValFS(pFG(nCnt, FGCOL_ODQty))
-        vQtyCheckOut = ValFS(pFG(nCnt, FGCOL_GQty))
-        pvSaleQty = ValFS(pFG(nCnt, FGCOL_SaleQty))
+        Dim vQtyScrap As Decimal
+        Dim vQtyGift As Decimal
+        Dim vSaleQty As Decimal
+        vQtyFirst = ValFS(pFG(pvRow, FGCOL_BBQty))
+        vQtyAdd = ValFS(pFG(pvRow, FGCOL_Qty))
+        vQtyMove = ValFS(pFG(pvRow, FGCOL_InQty))
+        Dim vQtyTaste As Decimal = ValFS(pFG(pvRow, FGCOL_TQty))
+        vQtyMoveOut = ValFS(pFG(pvRow, FGCOL_OutQty))
+        vQtyScrap = ValFS(pFG(pvRow, FGCOL_ODQty))
+        vQtyGift = ValFS(pFG(pvRow, FGCOL_GQty))
+        vSaleQty = ValFS(pFG(pvRow, FGCOL_SaleQty))
         ' This is the balance without the adjustment, so that AdjustQty is the gap to the counted
         ' figure. For example, a balance of 9 with 10 counted in column 12 stores 1 in column 14.
         ' CalcPCQtyAmt then gives back 10 from the same row.
-        Dim pvStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vSaleMM - vQtySamples - vQtyCheckOut - pvSaleQty
-        Dim pvPCQty As Decimal = ValFS(pFG(nCnt, FGCOL_PCQty))
-        Dim pvAdjustQty As Decimal = pvPCQty - pvStockQty
-        Dim pvPCPrice As Decimal = ValFS(pFG(nCnt, FGCOL_Price))
-        Dim pvPCAmt As Decimal = pvPCQty * pvPCPrice
-        pFG(nCnt, FGCOL_AdjustQty) = pvAdjustQty
-        pFG(nCnt, FGCOL_PCAmt) = FormatFS(pvPCAmt, gAmtFmt)
+        Dim vStockQty As Decimal = vQtyFirst + vQtyAdd + vQtyMove - vQtyMoveOut - vQtyTaste - vQtyScrap - vQtyGift - vSaleQty
+        Dim vPCQty As Decimal = ValFS(pFG(pvRow, FGCOL_PCQty))
+        Dim vAdjustQty As Decimal = vPCQty - vStockQty
+        Dim vPCPrice As Decimal = ValFS(pFG(pvRow, FGCOL_Price))
+        Dim vPCAmt As Decimal = vPCQty * vPCPrice
+        pFG(pvRow, FGCOL_AdjustQty) = vAdjustQty
+        pFG(pvRow, FGCOL_PCAmt) = FormatFS(vPCAmt, gAmtFmt)
         ' The total sums column 13 over every data row and is refreshed here. CalcPCQtyAmt does
         ' not update txtPCAmtTotal.
-        Dim pvPCAmtTotal As Decimal = CType(pFG.Aggregate(AggregateEnum.Sum, _
+        Dim vPCAmtTotal As Decimal = CType(pFG.Aggregate(AggregateEnum.Sum, _
                                                         1, _
                                                         FGCOL_PCAmt, _
                                                         pFG.Rows - 1, _
                                                         FGCOL_PCAmt), Decimal)
-        txtPCAmtTotal.Text = FormatFS(pvPCAmtTotal, gAmtFmt)
+        txtPCAmtTotal.Text = FormatFS(vPCAmtTotal, gAmtFmt)
 ExitSub:
         On Error Resume Next
         Exit Sub
