@@ -7,7 +7,7 @@ Partial Public Class fmAP401
         On Error GoTo ERR_PROC
         Dim rsTemp As FitsRS
         Dim vStr As String = "", vMB As String = ""
-        Dim vNeedBQty, vODQty, vTQty, vAdjustQty, vGQty, vSaleQty, vSaleQty1 As Object
+        Dim vNeedBQty, vTQty, vAdjustQty, vGQty, vSaleQty, vSaleQty1 As Object
         Dim vProdDate, vSaleTime, vPCQty, vRemark As Object
         Dim vItemName As Object
 
@@ -34,9 +34,9 @@ Partial Public Class fmAP401
             vRemark = fgEdit(vi, FGCOL_Remark)
 
             vBQty = ValFS(fgEdit(vi, FGCOL_BBQty))
-            vInQty = ValFS(fgEdit(vi, FGCOL_Qty))
-            vOutQty = ValFS(fgEdit(vi, FGCOL_InQty))
-            vODQty = ValFS(fgEdit(vi, FGCOL_OutQty))
+            vQty = ValFS(fgEdit(vi, FGCOL_Qty))
+            vInQty = ValFS(fgEdit(vi, FGCOL_InQty))
+            vOutQty = ValFS(fgEdit(vi, FGCOL_OutQty))
             vGQty = ValFS(fgEdit(vi, FGCOL_GQty))
             vTQty = ValFS(fgEdit(vi, FGCOL_TQty))
             vSaleQty = ValFS(fgEdit(vi, FGCOL_SaleQty))
@@ -60,7 +60,7 @@ Partial Public Class fmAP401
             ' Stock on hand is col3 + col4 + col5 − col6 + col14, and sold is col10 + col8 + col7
             ' plus the PRODI price-type-4 sum. E.g. 10 + 2 + 0 − 0 + 0 = 12 against 9 + 3 = 12
             ' counts as sold out.
-            vNeedBQty = vBQty + vInQty + vOutQty - vODQty + vAdjustQty
+            vNeedBQty = vBQty + vQty + vInQty - vOutQty + vAdjustQty
             vSaleQty = vSaleQty + vSaleQty1 + vTQty + vGQty
 
             ''若庫存量不大於銷售量, 則借用售貨日誌檢查單品最後出現時間
@@ -116,10 +116,10 @@ ERR_PROC:
             vSQL = "select Remark From MenuItem "
             vSQL = vSQL & " Where ItemName = " & QuotStr(vItemName, False)
             rsTemp = goFC.Execute(vSQL, 0)
-            vRemark = ValFS(fgEdit(vi, FGCOL_PCQty))
+            vPCQty = ValFS(fgEdit(vi, FGCOL_PCQty))
             vHideQty = False
             ' A row can be hidden only when columns 12, 4, 3 and 5 are all zero.
-            If vRemark = 0 And ValFS(fgEdit(vi, FGCOL_Qty)) = 0 Then
+            If vPCQty = 0 And ValFS(fgEdit(vi, FGCOL_Qty)) = 0 Then
                 If ValFS(fgEdit(vi, FGCOL_BBQty)) = 0 And ValFS(fgEdit(vi, FGCOL_InQty)) = 0 Then
                     vHideQty = True
                 End If
@@ -142,20 +142,20 @@ ERR_PROC:
 
     Private Sub cmdPrintStock_Click(sender As System.Object, e As System.EventArgs) Handles cmdPrintStock.Click
         On Error GoTo ERR_PROC
-        Dim Ctl As Object, vCmd As String
+        Dim vPrinter As Object, vCmd As String
         Dim vi
         Dim vHead As String
         Dim vTopics, vTopicsP As String
         Dim vStr As String = "", vMB As String = ""
-        Dim vPCQty, vSaleQty, vAdjustQty, vBBQty, vQty, vItemName As Object
-        Dim vSQty As String
+        Dim vPCQty, vSaleQty, vAdjustQty, vBBQty, vPrice, vItemName As Object
+        Dim vLine As String
         Dim frmVSPBlank As New frmVSPBlank
         ' When not printing to A4, the printer named in the AP7/KP/CPrinter setting is used if it
         ' is installed; otherwise the default device stays.
         If chkA4TOreport.Checked = False Then
-            Ctl = GetSetting("AP7", "KP", "CPrinter")
-            If frmVSPBlank.IsPrinterInstalled(Ctl) = True Then
-                frmVSPBlank.vsp.Device = Ctl
+            vPrinter = GetSetting("AP7", "KP", "CPrinter")
+            If frmVSPBlank.IsPrinterInstalled(vPrinter) = True Then
+                frmVSPBlank.vsp.Device = vPrinter
             End If
         End If
 
@@ -232,7 +232,7 @@ ERR_PROC:
                 vBBQty = ValFS(fgEdit(vi, FGCOL_BBQty))
                 vSaleQty = ValFS(fgEdit(vi, FGCOL_SaleQty))
                 vPCQty = ValFS(fgEdit(vi, FGCOL_PCQty))
-                vQty = ValFS(fgEdit(vi, FGCOL_Price))
+                vPrice = ValFS(fgEdit(vi, FGCOL_Price))
                 ' When print-all is unchecked, rows whose columns 12, 10 and 3 are all zero are
                 ' left off the sheet.
                 If chkPrintStockAll.Checked Then
@@ -245,21 +245,21 @@ ERR_PROC:
                 End If
 
                 If fgEdit(vi, FGCOL_PCQty) = "--" Then
-                    vSQty = vItemName & "#"
+                    vLine = vItemName & "#"
                     If .PageWidth > 5000 Then
-                        .AddTable("<4600;", "", vSQty, Color.Yellow, "", True)
+                        .AddTable("<4600;", "", vLine, Color.Yellow, "", True)
                     Else
-                        .AddTable("<3500;", "", vSQty, Color.Yellow, "", True)
+                        .AddTable("<3500;", "", vLine, Color.Yellow, "", True)
                     End If
-                    frmVSPBlank.AddFGLine(vSQty)
+                    frmVSPBlank.AddFGLine(vLine)
                 Else
                     ' Only three cells are filled, so the last column stays blank on the sheet.
-                    vSQty = vItemName & "#"
-                    vSQty = vSQty & vQty & "#"
-                    vSQty = vSQty & vPCQty & "#"
-                    vSQty = vSQty & ";"
-                    .AddTable(vTopics, vTopicsP, vSQty, Color.Yellow, "", True)
-                    frmVSPBlank.AddFGLine(vSQty)
+                    vLine = vItemName & "#"
+                    vLine = vLine & vPrice & "#"
+                    vLine = vLine & vPCQty & "#"
+                    vLine = vLine & ";"
+                    .AddTable(vTopics, vTopicsP, vLine, Color.Yellow, "", True)
+                    frmVSPBlank.AddFGLine(vLine)
                 End If
 NEXT_1:
             Next
@@ -384,7 +384,7 @@ ERR_PROC:
         On Error GoTo ERR_PROC
         Dim MyErr As Integer, vStr As String = ""
         Dim vc, vi, vRCount As Integer
-        Dim vBQTy, vIQty, vOQty, vOAmt, vPCQty, vPCAmt, vTQty, vODQty, vAdjQty, vSQty, vGQty, vWPrice, vPCAmt1 As Decimal
+        Dim vBQTy, vIQty, vOQty, vOAmt, vPCQty, vPCAmt, vTQty, vODQty, vAdjQty, vSQty, vGQty, vQty, vPCAmt1 As Decimal
         LoadProdRPTdata = False
 
         vSQL = "Select proddate , ItemName , Price , BBQty , Qty , InQty , OutQty , "
@@ -404,11 +404,11 @@ ERR_PROC:
         vRCount = 0
         For vc = 1 To pFG.Rows - 1
             vBQTy = ValFS(pFG(vc, FGCOL_BBQty))
-            vWPrice = ValFS(pFG(vc, FGCOL_Qty))
+            vQty = ValFS(pFG(vc, FGCOL_Qty))
             vIQty = ValFS(pFG(vc, FGCOL_InQty))
             vOQty = ValFS(pFG(vc, FGCOL_OutQty))
-            vODQty = ValFS(pFG(vc, FGCOL_TQty))
-            vTQty = ValFS(pFG(vc, FGCOL_ODQty))
+            vTQty = ValFS(pFG(vc, FGCOL_TQty))
+            vODQty = ValFS(pFG(vc, FGCOL_ODQty))
             vGQty = ValFS(pFG(vc, FGCOL_GQty))
             vSQty = ValFS(pFG(vc, FGCOL_SaleQty))
             vPCQty = ValFS(pFG(vc, FGCOL_PCQty))
@@ -416,7 +416,7 @@ ERR_PROC:
             ' Balance check: col3 + col4 + col5 − col6 − col8 − col9 − col7 − col10 + col14 −
             ' col12 must be zero. E.g. 10 + 5 + 0 − 0 − 0 − 0 − 0 − 12 + 0 − 3 = 0 leaves the row
             ' plain; any other result paints the whole row and adds one to the count.
-            If vBQTy + vWPrice + vIQty - vOQty - vODQty - vTQty - vGQty - vSQty + vAdjQty - vPCQty <> 0 Then
+            If vBQTy + vQty + vIQty - vOQty - vTQty - vODQty - vGQty - vSQty + vAdjQty - vPCQty <> 0 Then
                 pFG.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, vc, 1, vc, pFG.Cols - 1) = Color.MediumVioletRed
                 vRCount = vRCount + 1
             End If
