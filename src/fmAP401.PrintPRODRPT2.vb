@@ -57,7 +57,7 @@ Partial Public Class fmAP401
         Dim vPrint As New frmPrint
 
         ' A new printout starts out marked as unchanged.
-        mvUpdateFlag = CStr(False)
+        mvUpdateFlag = False
         vPrint.fvHeader = _T("生產進銷存日報表", "")
         vPrint.fvProgID = "AP401"
 		vSQL = " SELECT  *  "
@@ -301,27 +301,27 @@ ErrHand:
 		Dim vCnt As String = ""
 		Dim vRow As Object
 		Dim vName As Object
-		Dim vToday As Object
+		Dim vODQty As Object
 		Dim vType As Object
 		Dim vRemark As Object
-		Dim vTTQty As Object
+		Dim vPCQty As Object
 		Dim vAmt As Object
-        Dim vSumTTQty As Object
+        Dim vSumPCQty As Object
 
 		
 		On Error GoTo ErrHand
 		
         vMsg = _T("不要自動下架的項目請在MENU檔中備註欄設:NAS", "")
 		DisplblMsg(lblMsg, vMsg, 0)
-        vSumTTQty = 0
+        vSumPCQty = 0
 		
 		' Row 0 is the header row.
 		For vRow = 1 To fgEdit.Rows - 1
 			fgEdit.Row = vRow
 			vName = fgEdit(vRow, FGCOL_ItemName)
-			vToday = ValFS(CStr(fgEdit(vRow, FGCOL_ODQty)))
-			vTTQty = ValFS(CStr(fgEdit(vRow, FGCOL_PCQty)))
-			vAmt = ValFS(CStr(fgEdit(vRow, FGCOL_PCAmt)))
+			vODQty = ValFS(fgEdit(vRow, FGCOL_ODQty))
+			vPCQty = ValFS(fgEdit(vRow, FGCOL_PCQty))
+			vAmt = ValFS(fgEdit(vRow, FGCOL_PCAmt))
 			vSQL = "select Remark, ItemType From MenuItem "
 			vSQL = vSQL & " Where ItemName = " & QuotStr(vName, False)
 			vSQL = vSQL & "   And TypeNo < 900 "
@@ -339,22 +339,22 @@ ErrHand:
 				GoTo Nextrow
 			End If
 			
-			' Stock left over is booked as sold. For example, remaining 3 with sales 10 gives
-			' sales 13 and stock 0. Negative remaining stock, which is more than expected, becomes
-			' a positive adjustment instead, and sales stay as they are. For example, -2 gives an
+			' Stock left over is booked as off-shelf. For example, remaining 3 with off-shelf 10 gives
+			' off-shelf 13 and stock 0. Negative remaining stock, which is more than expected, becomes
+			' a positive adjustment instead, and off-shelf stays as it is. For example, -2 gives an
 			' adjustment of 2.
-			If vTTQty < 0 Then '多出的不會下架
-				fgEdit(vRow, FGCOL_AdjustQty) = vTTQty * -1 '盤差數為-1*多出的部份!
+			If vPCQty < 0 Then '多出的不會下架
+				fgEdit(vRow, FGCOL_AdjustQty) = vPCQty * -1 '盤差數為-1*多出的部份!
 			Else
-				fgEdit(vRow, FGCOL_ODQty) = vTTQty + vToday '將不同的部份加入到銷售數
+				fgEdit(vRow, FGCOL_ODQty) = vPCQty + vODQty '將不同的部份加入到下架數
 			End If
             ' In both cases the remaining stock and its value end up at zero.
             fgEdit(vRow, FGCOL_PCQty) = 0
 			fgEdit(vRow, FGCOL_PCAmt) = 0
-			If vTTQty <> 0 Then
-                fgEdit(vRow, FGCOL_Remark) = _T("下架:", "") & vTTQty
+			If vPCQty <> 0 Then
+                fgEdit(vRow, FGCOL_Remark) = _T("下架:", "") & vPCQty
                 ' The logged sum is net, so negatives reduce it. For example, 3 and -2 log 1.
-                vSumTTQty = vSumTTQty + vTTQty
+                vSumPCQty = vSumPCQty + vPCQty
             End If
 			
 			
@@ -365,11 +365,11 @@ Nextrow:
 		' The totals are recalculated because stock amounts were zeroed above.
 		Call CalcPCAmtTotal(fgEdit)
 		' The flag marks the grid as changed.
-		mvUpdateFlag = CStr(True)
+		mvUpdateFlag = True
 
         vMsg = _T("不要自動下架的項目請在MENU檔中備註欄設:NAS", "")
         DisplblMsg(lblMsg, vMsg, 0)
-        vMsg = _T("自動下架數", "") & ":" & vSumTTQty
+        vMsg = _T("自動下架數", "") & ":" & vSumPCQty
         WriteAPLog(App.EXEName, _T("自動下架", ""), vMsg, Nothing)
 		
 ExitProc: 
