@@ -141,11 +141,11 @@ ErrHandler:
 
         Dim frm As frmPrint, rs As FitsRS
         Dim vSQL, vItemList As String, vPrintTitleNo As String = ""
-        Dim vF4, vF5, vF7, vF8, vF9, vF10, vF11, vF12, vF13, vF14, vF15, vF16
-        Dim vAmtQty As Object
-        Dim vF1, vF3, vF1A, vF16A, vPrice, vT1F, vT2F, vT3F, vT4F
-        Dim vTotT1F, vTotT2F, vTotT3F, vTotT4F, vTotF3, vTotF7, vTotF8, vTotF9, vTotSaleAmt, vTotPCAmt
-        Dim vFontL, vPrintTitle1, vStr
+        Dim vBBQty, vQty, vAdjustAmt, vGAmt, vTAmt, vSaleQty, vInQty, vPCQty, vOutQty, vGQty, vODQty, vTQty
+        Dim vAdjustQty As Object
+        Dim vItemName, vODAmt, vSaleAmt, vPCAmt, vPrice, vBBAmt, vQtyAmt, vInAmt, vOutAmt
+        Dim vTotBBAmt, vTotQtyAmt, vTotInAmt, vTotOutAmt, vTotODAmt, vTotAdjustAmt, vTotGAmt, vTotTAmt, vTotSaleAmt, vTotPCAmt
+        Dim vFmt, vPrintTitle1, vStr
         vItemList = pvItemList
         frm = New frmPrint
         frm.fvHeader = _T("生產進銷存日報表_") & FormatFS(pvSCDate, "YYYYMMDD")
@@ -158,16 +158,16 @@ ErrHandler:
         If Trim(vItemList) <> "" Then vSQL = vSQL & " And ItemName in (" & vItemList & ")"
         vSQL = vSQL & "  Order By RNo "
         rs = FitsDB.goFC.Execute(vSQL)
-        vTotT1F = 0
-        vTotT2F = 0
-        vTotT3F = 0
-        vTotT4F = 0
-        vTotF8 = 0
-        vTotF9 = 0
-        vTotF3 = 0
+        vTotBBAmt = 0
+        vTotQtyAmt = 0
+        vTotInAmt = 0
+        vTotOutAmt = 0
+        vTotGAmt = 0
+        vTotTAmt = 0
+        vTotODAmt = 0
         vTotSaleAmt = 0
         vTotPCAmt = 0
-        vTotF7 = 0
+        vTotAdjustAmt = 0
 
         With frm.vsp
             frm.ResetPage(FGCOL_Remark)
@@ -183,77 +183,77 @@ ErrHandler:
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
             ' Thirteen column widths; every row below must have exactly thirteen fields in title
             ' order.
-            vFontL = "<2100#>800#>800#>650#>650#>650#>650#>650#>800#>700#>800#>700#1;"
+            vFmt = "<2100#>800#>800#>650#>650#>650#>650#>650#>800#>700#>800#>700#1;"
             vPrintTitle1 = _T("項目名稱#上期#生產量#轉入#轉出#贈送#試吃#報廢#銷售#庫存#金額#盤差#Remark;")  '2013.06.16
             vStr = vPrintTitle1
             frm.AddFGLine(vStr)
-            .AddTable(vFontL, "", vStr, "", Color.Yellow, False)
+            .AddTable(vFmt, "", vStr, "", Color.Yellow, False)
             Do While Not rs.EOF
-                vF1 = "" & rs("ItemName")
+                vItemName = "" & rs("ItemName")
                 vPrice = ValFS("" & rs("Price"))
-                vF4 = ValFS("" & rs("BBQty"))
-                vF5 = ValFS("" & rs("Qty"))
-                vF11 = ValFS("" & rs("InQty"))
-                vF13 = ValFS("" & rs("OutQty"))
-                vF14 = ValFS("" & rs("GQty"))
-                vF16 = ValFS("" & rs("TQty"))
-                vF15 = ValFS("" & rs("ODQty"))
-                vF10 = ValFS("" & rs("SaleQty"))
-                vF12 = ValFS("" & rs("PCQty"))  '報廢
+                vBBQty = ValFS("" & rs("BBQty"))
+                vQty = ValFS("" & rs("Qty"))
+                vInQty = ValFS("" & rs("InQty"))
+                vOutQty = ValFS("" & rs("OutQty"))
+                vGQty = ValFS("" & rs("GQty"))
+                vTQty = ValFS("" & rs("TQty"))
+                vODQty = ValFS("" & rs("ODQty"))
+                vSaleQty = ValFS("" & rs("SaleQty"))
+                vPCQty = ValFS("" & rs("PCQty"))
                 ' With skipping on, a row is dropped only when all ten quantities are zero.
                 ' AdjustQty is not checked, so a row with only a stock difference is also dropped.
                 If chkPrintSkip.Checked Then
-                    If vF10 = 0 And vF5 = 0 And vF12 = 0 Then
-                        If vF4 = 0 And vF14 = 0 And vF16 = 0 And vF15 = 0 Then
-                            If vF11 = 0 And vF13 = 0 Then GoTo NextRecordSet
+                    If vSaleQty = 0 And vQty = 0 And vPCQty = 0 Then
+                        If vBBQty = 0 And vGQty = 0 And vTQty = 0 And vODQty = 0 Then
+                            If vInQty = 0 And vOutQty = 0 Then GoTo NextRecordSet
                         End If
                     End If
                 End If
-                vF1A = ValFS("" & rs("SaleAmt"))  '2010.03.23
-                vF16A = ValFS("" & rs("PCAmt"))  '2010.03.23
-                vAmtQty = ValFS("" & rs("AdjustQty"))  '2010.04.21
+                vSaleAmt = ValFS("" & rs("SaleAmt"))  '2010.03.23
+                vPCAmt = ValFS("" & rs("PCAmt"))  '2010.03.23
+                vAdjustQty = ValFS("" & rs("AdjustQty"))  '2010.04.21
 
                 ' Each amount is quantity times unit price, e.g. BBQty 12 at price 35 gives 420.
-                vT1F = vF4 * vPrice
-                vT2F = vF5 * vPrice
-                vT3F = vF11 * vPrice
-                vT4F = vF13 * vPrice
-                vF8 = vF14 * vPrice
-                vF9 = vF16 * vPrice
-                vF3 = vF15 * vPrice
-                vF7 = vAmtQty * vPrice
-                vTotT1F = vTotT1F + vT1F
-                vTotT2F = vTotT2F + vT2F
-                vTotT3F = vTotT3F + vT3F
-                vTotT4F = vTotT4F + vT4F
-                vTotF8 = vTotF8 + vF8
-                vTotF9 = vTotF9 + vF9
-                vTotF3 = vTotF3 + vF3
-                vTotSaleAmt = vTotSaleAmt + vF1A  '2010.03.23
-                vTotPCAmt = vTotPCAmt + vF16A  '2010.03.23
-                vTotF7 = vTotF7 + vF7  '2010.04.21
+                vBBAmt = vBBQty * vPrice
+                vQtyAmt = vQty * vPrice
+                vInAmt = vInQty * vPrice
+                vOutAmt = vOutQty * vPrice
+                vGAmt = vGQty * vPrice
+                vTAmt = vTQty * vPrice
+                vODAmt = vODQty * vPrice
+                vAdjustAmt = vAdjustQty * vPrice
+                vTotBBAmt = vTotBBAmt + vBBAmt
+                vTotQtyAmt = vTotQtyAmt + vQtyAmt
+                vTotInAmt = vTotInAmt + vInAmt
+                vTotOutAmt = vTotOutAmt + vOutAmt
+                vTotGAmt = vTotGAmt + vGAmt
+                vTotTAmt = vTotTAmt + vTAmt
+                vTotODAmt = vTotODAmt + vODAmt
+                vTotSaleAmt = vTotSaleAmt + vSaleAmt  '2010.03.23
+                vTotPCAmt = vTotPCAmt + vPCAmt  '2010.03.23
+                vTotAdjustAmt = vTotAdjustAmt + vAdjustAmt  '2010.04.21
 
                 ' Zeros are blanked only after the totals are added, because the totals need the
                 ' numbers.
-                If vF4 = 0 Then vF4 = ""
-                If vF5 = 0 Then vF5 = ""
-                If vF11 = 0 Then vF11 = ""
-                If vF13 = 0 Then vF13 = ""
-                If vF16 = 0 Then vF16 = "" '20111129
-                If vF15 = 0 Then vF15 = ""
-                If vF14 = 0 Then vF14 = ""
-                If vF10 = 0 Then vF10 = ""
-                If vAmtQty = 0 Then vAmtQty = ""
+                If vBBQty = 0 Then vBBQty = ""
+                If vQty = 0 Then vQty = ""
+                If vInQty = 0 Then vInQty = ""
+                If vOutQty = 0 Then vOutQty = ""
+                If vTQty = 0 Then vTQty = "" '20111129
+                If vODQty = 0 Then vODQty = ""
+                If vGQty = 0 Then vGQty = ""
+                If vSaleQty = 0 Then vSaleQty = ""
+                If vAdjustQty = 0 Then vAdjustQty = ""
                 vStr = ""
                 vStr = vStr & (rs("ItemName") & "") & "#"
-                vStr = vStr & vF4 & "#"
-                vStr = vStr & vF5 & "#"
-                vStr = vStr & vF11 & "#"
-                vStr = vStr & vF13 & "#"
-                vStr = vStr & vF14 & "#"
-                vStr = vStr & vF16 & "#" '20111129
-                vStr = vStr & vF15 & "#"
-                vStr = vStr & vF10 & "#"
+                vStr = vStr & vBBQty & "#"
+                vStr = vStr & vQty & "#"
+                vStr = vStr & vInQty & "#"
+                vStr = vStr & vOutQty & "#"
+                vStr = vStr & vGQty & "#"
+                vStr = vStr & vTQty & "#" '20111129
+                vStr = vStr & vODQty & "#"
+                vStr = vStr & vSaleQty & "#"
                 ' PCQty is read again here, so a zero prints as 0 rather than blank.
                 vStr = vStr & ValFS("" & rs("PCQty")) & "#"
                 vStr = vStr & ValFS("" & rs("PCAmt")) & "#" '2010.03.23
@@ -263,7 +263,7 @@ ErrHandler:
                     vStr = vStr & ValFS(rs("AdjustQty")) & "#"
                 End If
                 vStr = vStr & rs("Remark") & ";"
-                .AddTable(vFontL, vPrintTitle1, vStr, Color.Yellow, "", True)
+                .AddTable(vFmt, vPrintTitle1, vStr, Color.Yellow, "", True)
                 frm.AddFGLine(vStr)
 NextRecordSet:
                 rs.MoveNext()
@@ -273,19 +273,19 @@ NextRecordSet:
             ' empty Remark.
             vStr = ""
             vStr = vStr & _T("每日總金額") & "#"
-            vStr = vStr & vTotT1F & "#"
-            vStr = vStr & vTotT2F & "#"
-            vStr = vStr & vTotT3F & "#"
-            vStr = vStr & vTotT4F & "#"
-            vStr = vStr & vTotF8 & "#"
-            vStr = vStr & vTotF9 & "#"
-            vStr = vStr & vTotF3 & "#"
+            vStr = vStr & vTotBBAmt & "#"
+            vStr = vStr & vTotQtyAmt & "#"
+            vStr = vStr & vTotInAmt & "#"
+            vStr = vStr & vTotOutAmt & "#"
+            vStr = vStr & vTotGAmt & "#"
+            vStr = vStr & vTotTAmt & "#"
+            vStr = vStr & vTotODAmt & "#"
             vStr = vStr & vTotSaleAmt & "#"
             vStr = vStr & "" & "#"
             vStr = vStr & vTotPCAmt & "#"
-            vStr = vStr & vTotF7 & "#" '2010.04.21
+            vStr = vStr & vTotAdjustAmt & "#" '2010.04.21
             vStr = vStr & ";"
-            .AddTable(vFontL, vPrintTitle1, vStr, Color.Yellow, "", True)
+            .AddTable(vFmt, vPrintTitle1, vStr, Color.Yellow, "", True)
             frm.AddFGLine(vStr)
             .FontSize = 10
             .EndDoc()
