@@ -7,8 +7,8 @@ Partial Public Class fmAP401
         Dim sTmp As String = "", sFmt As String = ""
         Dim vPrice, vPrdDate, vItemName, sPrtItemName, vFmt, vTitle
         Dim iCnt
-        Dim vQty, vTQty, vTAmt, vTstAmt, vAmt, vCantSaleQty, vCantSaleAmt, vSaleQty, vSaleAmt, vDisQty, vODQty, vODAmt, vGiftQty, vGiftAmt, vLossQty, vLossAmt, vSumDiscount
-        Dim gQty, gAmt, gTQty, gTAmt, gShelfQty, gDisQty, gDisAmt, gSaleQty, gSaleAmt, gODQty, gODAmt, gCantSaleQty, gCantSaleAmt, gGiftQty, gGiftAmt, gLossQty, gLossAmt
+        Dim vQty, vTQty, vQtyAmt, vCantSaleAmt, vShelfQty, vCantSaleQty, vSaleQty, vShelfAmt, vGQty, vODQty, vSaleAmt, vGiftQty, vGiftAmt, vLossQty, vLossAmt, vSumDiscount
+        Dim gQty, gQtyAmt, gTQty, gCantSaleAmt, gShelfQty, gDisQty, gDisAmt, gSaleQty, gShelfAmt, gODQty, gSaleAmt, gCantSaleQty, gGiftQty, gGiftAmt, gLossQty, gLossAmt
 
         Cursor = Cursors.WaitCursor
         xFrm = New frmPrint
@@ -50,21 +50,21 @@ Partial Public Class fmAP401
             Else
                 ' These are the grand totals. They are reset only here, so per-row values must be
                 ' added once per printed row.
-                gQty = 0 : gAmt = 0 : gCantSaleQty = 0 : gTAmt = 0 : gShelfQty = 0 : gSaleAmt = 0 : gSaleQty = 0 : gODAmt = 0
-                gDisQty = 0 : gDisAmt = 0 : gTQty = 0 : gODQty = 0 : gCantSaleAmt = 0
+                gQty = 0 : gQtyAmt = 0 : gCantSaleQty = 0 : gCantSaleAmt = 0 : gShelfQty = 0 : gShelfAmt = 0 : gSaleQty = 0 : gSaleAmt = 0
+                gDisQty = 0 : gDisAmt = 0 : gTQty = 0 : gODQty = 0
 
                 While xRS.EOF = False
                     ' Reset per row, so an item with no PRODI defective rows keeps vCantSaleQty at
                     ' 0.
-                    vQty = 0 : vTAmt = 0 : vCantSaleQty = 0 : vTstAmt = 0 : vAmt = 0 : vSaleAmt = 0
-                    vSaleQty = 0 : vODAmt = 0 : vTQty = 0 : vDisQty = 0 : vGiftQty = 0 : vGiftAmt = 0
-                    vSumDiscount = 0 : vCantSaleAmt = 0 : vODQty = 0
+                    vQty = 0 : vQtyAmt = 0 : vCantSaleQty = 0 : vCantSaleAmt = 0 : vShelfQty = 0 : vShelfAmt = 0
+                    vSaleQty = 0 : vSaleAmt = 0 : vTQty = 0 : vGQty = 0 : vGiftQty = 0 : vGiftAmt = 0
+                    vSumDiscount = 0 : vODQty = 0
                     vItemName = "" & xRS.Item("ItemName")
                     vPrice = ValFS("" & xRS.Item("Price")) '售價
                     vQty = ValFS("" & xRS.Item("Qty")) '產量
                     vSaleQty = ValFS("" & xRS.Item("SaleQty")) '銷售
-                    vTQty = ValFS("" & xRS.Item("TQty")) '贈送量
-                    vDisQty = ValFS("" & xRS.Item("GQty")) '試吃
+                    vTQty = ValFS("" & xRS.Item("TQty")) '試吃
+                    vGQty = ValFS("" & xRS.Item("GQty")) '贈送
                     vODQty = ValFS("" & xRS.Item("ODQty")) '報廢
 
                     ' A zero-production row is left out of both the printout and the totals when
@@ -90,14 +90,12 @@ Partial Public Class fmAP401
                         ' ODQty 3. Production amount 300, defective amount 60, shelf quantity 8
                         ' with amount 240, sales amount 180, gift/sample 2 with amount 60, scrap 1
                         ' with amount 30.
-                        vTAmt = vQty * vPrice
-                        vTstAmt = vCantSaleQty * vPrice
-                        ' vAmt holds a quantity: production less defective. It is printed as the
-                        ' shelf quantity.
-                        vAmt = vQty - vCantSaleQty
-                        vSaleAmt = vAmt * vPrice
-                        vODAmt = vSaleQty * vPrice
-                        vGiftQty = vTQty + vDisQty
+                        vQtyAmt = vQty * vPrice
+                        vCantSaleAmt = vCantSaleQty * vPrice
+                        vShelfQty = vQty - vCantSaleQty
+                        vShelfAmt = vShelfQty * vPrice
+                        vSaleAmt = vSaleQty * vPrice
+                        vGiftQty = vTQty + vGQty
                         vGiftAmt = vGiftQty * vPrice
                         ' The defective quantity is taken out of ODQty before scrap is printed.
                         ' The result goes negative when defective exceeds ODQty.
@@ -105,13 +103,13 @@ Partial Public Class fmAP401
                         vLossAmt = vLossQty * vPrice
 
                         gQty = gQty + vQty
-                        gAmt = gAmt + vTAmt
+                        gQtyAmt = gQtyAmt + vQtyAmt
                         gCantSaleQty = gCantSaleQty + vCantSaleQty
-                        gTAmt = gTAmt + vTstAmt
-                        gShelfQty = gShelfQty + vAmt
-                        gSaleAmt = gSaleAmt + vSaleAmt
+                        gCantSaleAmt = gCantSaleAmt + vCantSaleAmt
+                        gShelfQty = gShelfQty + vShelfQty
+                        gShelfAmt = gShelfAmt + vShelfAmt
                         gSaleQty = gSaleQty + vSaleQty
-                        gODAmt = gODAmt + vODAmt
+                        gSaleAmt = gSaleAmt + vSaleAmt
                         gGiftQty = gGiftQty + vGiftQty
                         gGiftAmt = gGiftAmt + vGiftAmt
                         gLossQty = gLossQty + vLossQty
@@ -121,15 +119,14 @@ Partial Public Class fmAP401
                         sPrtItemName = sPrtItemName & vItemName & "#"
                         sPrtItemName = sPrtItemName & vPrice & "#"
                         sPrtItemName = sPrtItemName & vQty & "#"
-                        sPrtItemName = sPrtItemName & vTAmt & "#"
+                        sPrtItemName = sPrtItemName & vQtyAmt & "#"
                         sPrtItemName = sPrtItemName & vCantSaleQty & "#" '不良
-                        sPrtItemName = sPrtItemName & vTstAmt & "#"
-                        sPrtItemName = sPrtItemName & vAmt & "#" '上架
-                        sPrtItemName = sPrtItemName & vSaleAmt & "#"
-                        ' The sales quantity comes after the shelf amount, matching the 當日銷售
-                        ' column. The sales amount is held in vODAmt.
+                        sPrtItemName = sPrtItemName & vCantSaleAmt & "#"
+                        sPrtItemName = sPrtItemName & vShelfQty & "#" '上架
+                        sPrtItemName = sPrtItemName & vShelfAmt & "#"
+                        ' The sales quantity comes after the shelf amount, matching the 當日銷售 column.
                         sPrtItemName = sPrtItemName & vSaleQty & "#"
-                        sPrtItemName = sPrtItemName & vODAmt & "#"
+                        sPrtItemName = sPrtItemName & vSaleAmt & "#"
                         sPrtItemName = sPrtItemName & vGiftQty & "#" '贈送/試吃
                         sPrtItemName = sPrtItemName & vGiftAmt & "#"
                         sPrtItemName = sPrtItemName & vLossQty & "#" '報廢
@@ -149,13 +146,13 @@ Partial Public Class fmAP401
             sPrtItemName = sPrtItemName & iCnt & _T("筆", "") & "#"
             sPrtItemName = sPrtItemName & "" & "#" '不印單價
             sPrtItemName = sPrtItemName & gQty & "#"
-            sPrtItemName = sPrtItemName & gAmt & "#"
+            sPrtItemName = sPrtItemName & gQtyAmt & "#"
             sPrtItemName = sPrtItemName & gCantSaleQty & "#"
-            sPrtItemName = sPrtItemName & gTAmt & "#"
+            sPrtItemName = sPrtItemName & gCantSaleAmt & "#"
             sPrtItemName = sPrtItemName & gShelfQty & "#"
-            sPrtItemName = sPrtItemName & gSaleAmt & "#"
+            sPrtItemName = sPrtItemName & gShelfAmt & "#"
             sPrtItemName = sPrtItemName & gSaleQty & "#"
-            sPrtItemName = sPrtItemName & gODAmt & "#"
+            sPrtItemName = sPrtItemName & gSaleAmt & "#"
             sPrtItemName = sPrtItemName & gGiftQty & "#"
             sPrtItemName = sPrtItemName & gGiftAmt & "#"
             sPrtItemName = sPrtItemName & gLossQty & "#"
