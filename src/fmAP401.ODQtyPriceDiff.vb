@@ -10,7 +10,7 @@ Partial Public Class fmAP401
         Dim sFmt As String
         Dim sHdr As String
         Dim sT As String
-        Dim sPaper As String
+        Dim sPrinter As String
 
         Dim oProdDate As Object
         Dim oItemName As Object
@@ -38,16 +38,16 @@ Partial Public Class fmAP401
         If rs.EOF Then
             sT = _T("當日沒有下架數量", "")
             frmMsg.ShowMsg(sT, "", False)
-            GoTo ErrandOLine
+            GoTo ErrHandler1
         End If
 
         frmV = New frmVSPBlank
-        sPaper = GetSetting("AP7", "KP", "CPrinter")
+        sPrinter = GetSetting("AP7", "KP", "CPrinter")
         ' If the configured printer is not installed, the preview keeps its default device.
-        If frmV.IsPrinterInstalled(sPaper) = False Then
+        If frmV.IsPrinterInstalled(sPrinter) = False Then
             ' 一律由電腦設定決定 Report Margin
         Else
-            frmV.vsp.Device = sPaper
+            frmV.vsp.Device = sPrinter
         End If
         ' The form stays disabled while the report builds. Every exit path runs through
         ' ErrHandler1, which enables it again.
@@ -115,7 +115,7 @@ Partial Public Class fmAP401
 
                 ' Rows that net to zero are skipped entirely. They add nothing to the totals and
                 ' print no line.
-                If oQty = 0 Then GoTo ErrandOLine2
+                If oQty = 0 Then GoTo NextRecord
 
                 oAmt = oQty * oPrice
                 oTQ = oTQ + oQty
@@ -125,7 +125,7 @@ Partial Public Class fmAP401
                 sT = sT & FormatFS(oAmt, gAmtFmt) & ";"
                 .AddTable(sFmt, sHdr, sT, System.Drawing.Color.Yellow, " ", True)
                 frmV.AddFGLine(sT)
-ErrandOLine2:
+NextRecord:
                 rs.MoveNext()
             Loop
             sT = _T("總計", "") & "#"
@@ -140,7 +140,6 @@ ErrandOLine2:
         Me.Cursor = Cursors.Default
 
 ' A "no data" exit falls through into the same cleanup as an error.
-ErrandOLine:
 ErrHandler1:
         On Error Resume Next
         Me.Enabled = True : Me.Cursor = Cursors.Default
@@ -159,7 +158,7 @@ ErrHandler:
         Dim sFmt As String
         Dim sHdr As String
         Dim sT As String
-        Dim sPaper As String
+        Dim sPrinter As String
 
         Dim oProdDate As Object
         Dim oItemName As Object
@@ -188,10 +187,10 @@ ErrHandler:
         If rs.EOF Then
             sT = _T("當日未做生產日報表計算", "")
             frmMsg.ShowMsg(sT, "", False)
-            GoTo ErrandOLine
+            GoTo ErrHandler1
         End If
         frmV = New frmVSPBlank
-        sPaper = GetSetting("AP7", "KP", "CPrinter")
+        sPrinter = GetSetting("AP7", "KP", "CPrinter")
         Me.Enabled = False : Me.Cursor = Cursors.WaitCursor
         frmV.ResetPage(6, "")
         sFmt = "<2100#>500#>500#>500#>600;"
@@ -326,7 +325,6 @@ ErrHandler:
         frmV.ShowDialog()
         Me.Cursor = Cursors.Default
 
-ErrandOLine:
 ErrHandler1:
         On Error Resume Next
         Me.Enabled = True : Me.Cursor = Cursors.Default
