@@ -83,11 +83,11 @@ ErrHand:
         pFG(pvRow, FGCOL_PCAmt) = FormatFS(vPCAmt, gAmtFmt)
         ' The total sums column 13 over every data row and is refreshed here. CalcPCQtyAmt does
         ' not update txtPCAmtTotal.
-        Dim vPCAmtTotal As Decimal = CType(pFG.Aggregate(AggregateEnum.Sum, _
+        Dim vPCAmtTotal As Decimal = pFG.Aggregate(AggregateEnum.Sum, _
                                                         1, _
                                                         FGCOL_PCAmt, _
                                                         pFG.Rows - 1, _
-                                                        FGCOL_PCAmt), Decimal)
+                                                        FGCOL_PCAmt)
         txtPCAmtTotal.Text = FormatFS(vPCAmtTotal, gAmtFmt)
 ExitSub:
         On Error Resume Next

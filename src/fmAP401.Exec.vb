@@ -128,7 +128,6 @@ errHND:
 
   Private Sub cmdQryItem_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdQryItem.Click
     On Error GoTo errHND
-    Dim myRS As FitsRS
     Dim s As String = ""
     Dim sSQL As String
     Dim s2 As String = ""
@@ -249,8 +248,6 @@ errHND:
         GoTo PROC_EXIT
 
     End Select
-
-    myRS = goFC.Execute(sSQL, 0)
 
     Call frmSelect.PickList(sSQL, sHeader, _T("明細查詢", ""), True)
 
@@ -381,9 +378,8 @@ errHND:
       rPR.ODQty = ValFS(pFG.Item(i, FGCOL_ODQty))
       rPR.SaleQty = ValFS(pFG.Item(i, FGCOL_SaleQty))
       rPR.PCQty = ValFS(pFG.Item(i, FGCOL_PCQty))
-      rPR.SaleAmt = ValFS(Format(pFG.Item(i, FGCOL_SaleAmt), ""))
+      rPR.SaleAmt = ValFS(pFG.Item(i, FGCOL_SaleAmt))
       rPR.PCAmt = ValFS(pFG.Item(i, FGCOL_PCAmt))
-      rPR.PCAmt = ValFS(rPR.PCAmt)
       rPR.AdjustQty = ValFS(pFG.Item(i, FGCOL_AdjustQty))
       rPR.Remark = pFG.Item(i, FGCOL_Remark)
 

@@ -176,7 +176,7 @@ L1:
         Dim iPCAmtTotal As Decimal
         ' Row 0 is the header, so the sum runs from row 1 to the last row of column 13 only. For
         ' example, rows holding 100, 250 and 0 give 350, which is shown in gAmtFmt.
-        iPCAmtTotal = CDec(pFG.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, FGCOL_PCAmt, pFG.Rows - 1, FGCOL_PCAmt))
+        iPCAmtTotal = pFG.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, FGCOL_PCAmt, pFG.Rows - 1, FGCOL_PCAmt)
         txtPCAmtTotal.Text = FormatFS(iPCAmtTotal, gAmtFmt)
         Exit Sub
 L1:

@@ -96,7 +96,6 @@ ERR_PROC:
 
     Private Sub cmdDispItem_Click(sender As System.Object, e As System.EventArgs) Handles cmdDispItem.Click
         On Error GoTo ERR_PROC
-        Dim rsTemp As FitsRS
         Dim vStr As String = "", vMB As String = ""
         Dim vItemName, vGQty, vTQty, vSaleQty, vWPrice, vRemark, vPCQty, vSQty
         Dim vis, vi
@@ -112,10 +111,6 @@ ERR_PROC:
         For vi = 1 To fgEdit.Rows - 1
             ' Rows tagged "TYPE" are never hidden.
             If fgEdit.RowData(vi) & "" = "TYPE" Then GoTo NEXT_1
-            vItemName = fgEdit(vi, FGCOL_ItemName)
-            vSQL = "select Remark From MenuItem "
-            vSQL = vSQL & " Where ItemName = " & QuotStr(vItemName, False)
-            rsTemp = goFC.Execute(vSQL, 0)
             vPCQty = ValFS(fgEdit(vi, FGCOL_PCQty))
             vHideQty = False
             ' A row can be hidden only when columns 12, 4, 3 and 5 are all zero.
