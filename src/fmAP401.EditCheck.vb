@@ -2,7 +2,6 @@ Imports C1.Win.C1FlexGrid
 
 Imports VB = Microsoft.VisualBasic
 Imports System.Math
-Imports ADODB
 Imports Microsoft.Win32
 
 Partial Public Class fmAP401

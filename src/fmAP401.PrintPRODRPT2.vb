@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports adodb
 Imports System.Drawing
 Imports AxVSPrinter8Lib
 Imports System.Math

@@ -1,5 +1,3 @@
-Imports ADODB
-
 Partial Public Class fmAP401
     Inherits System.Windows.Forms.Form
 

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports ADODB
 Imports C1.Win.C1FlexGrid
 Imports VB = Microsoft.VisualBasic
 

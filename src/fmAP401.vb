@@ -2,7 +2,6 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 
 Imports System.Runtime.InteropServices
-Imports ADODB
 Imports System.Windows.Forms
 Imports System.ComponentModel
 
