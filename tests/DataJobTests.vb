@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 3 to 6: calculate, save, query and clear a day.</summary>
+''' <summary>Calculate, save, query and clear a day.</summary>
 Public Class DataJobTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 25: 結束 ends the program, started as its own process from its own start.</summary>
+''' <summary>結束 ends the program, started as its own process from its own start.</summary>
 Public Class ExitTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 13 to 19 and 21: the work on the rows of 生產庫存明細.</summary>
+''' <summary>The work on the rows of 生產庫存明細.</summary>
 Public Class GridJobTests
 
     Private Const IDLE_NAS_ITEM As String = "('奶酥麵包', 'A03', 3, 1, 'P', '', '', 20, 'NAS')"

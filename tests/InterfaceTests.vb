@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.ComponentModel
 Imports System.Text
 
-''' <summary>Job 26: App and the data interfaces, and the rules of FitsRS the jobs rest on.</summary>
+''' <summary>App and the data interfaces, and the rules of FitsRS the jobs rest on.</summary>
 Public Class InterfaceTests
 
     <Fact>

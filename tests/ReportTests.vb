@@ -1,4 +1,4 @@
-''' <summary>Jobs 7 to 12 and 20: the report previews.</summary>
+''' <summary>The report previews.</summary>
 Public Class ReportTests
 
     <Fact>

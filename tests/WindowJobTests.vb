@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-''' <summary>Jobs 2, 22, 23 and 24: the date box, the options, the logs and the type list.</summary>
+''' <summary>The date box, the options, the logs and the type list.</summary>
 Public Class WindowJobTests
 
     <Fact>
