@@ -16,24 +16,24 @@ Partial Public Class fmAP401
     'Windows フォーム デザイナで必要です。
     Private components As System.ComponentModel.IContainer
 
-    ' fgTempの列タイトル CSVファイル取込時に使用する列番号と合わせる 
+    ' The columns of fgEdit, in the order of the header that initForm sets.
     Private Const FGCOL_PRODDate As Integer = 0     '製造日付
     Private Const FGCOL_ItemName As Integer = 1     '商品
     Private Const FGCOL_Price As Integer = 2        '単価
-    Private Const FGCOL_BBQty As Integer = 3        '本日日次数量
+    Private Const FGCOL_BBQty As Integer = 3        '上期
     ''' <summary>
-    ''' The quantity at 4 is carried from the previous day's figures, while 3 holds today's daily
-    ''' figure. Keep the two apart when reading or importing.
+    ''' 3 is the opening stock, the closing stock of the last saved day, while 4 holds the day's
+    ''' production. Keep the two apart when reading or importing.
     ''' </summary>
-    Private Const FGCOL_Qty As Integer = 4          '前日日次数量－前日売上数量
+    Private Const FGCOL_Qty As Integer = 4          '生產
     Private Const FGCOL_InQty As Integer = 5        '移動（内）－移動（外）
     Private Const FGCOL_OutQty As Integer = 6       '移動出
     ''' <summary>
-    ''' Current stock sits between the transfer columns and the order columns.
+    ''' Gifts, tasting and off-shelf (7 to 9) sit between the transfer columns and the sales columns.
     ''' </summary>
-    Private Const FGCOL_GQty As Integer = 7         '現在庫
-    Private Const FGCOL_TQty As Integer = 8         '発注数
-    Private Const FGCOL_ODQty As Integer = 9        'ｵｰﾀﾞｰ
+    Private Const FGCOL_GQty As Integer = 7         '贈送
+    Private Const FGCOL_TQty As Integer = 8         '試吃
+    Private Const FGCOL_ODQty As Integer = 9        '報廢
     Private Const FGCOL_SaleQty As Integer = 10     '販売数
     ''' <summary>
     ''' Each amount column follows its own quantity column: 11 is the amount for sales at 10, and 13
@@ -43,7 +43,7 @@ Partial Public Class fmAP401
     Private Const FGCOL_PCQty As Integer = 12       '本日売残
     Private Const FGCOL_PCAmt As Integer = 13       '金額
     Private Const FGCOL_AdjustQty As Integer = 14    '在庫調整（翌日分）
-    Private Const FGCOL_Remark As Integer = 15       '区分--KPTYPE
+    Private Const FGCOL_Remark As Integer = 15       '備註說明
     Private Const mcPRODCODE As String = "P"
 
     Private mvCakeKPTYPE As String
