@@ -15,7 +15,7 @@ Partial Public Class fmAP401
         ' function then returns False unless it was already set to True.
         On Error GoTo ErrorHand
 
-        Dim pDate As Date, pQs As FitsRS, pQs1 As FitsRS, pQs2 As FitsRS, myEvents As FitsRS, pMsg As String, firstDate As String, mySQL As String
+        Dim pDate As Date, pQs As FitsRS, pQs1 As FitsRS, pQs2 As FitsRS, myRS As FitsRS, pMsg As String, firstDate As String, mySQL As String
         Dim myItemName As Object, myOpenCode As Object, mySumQty As Object, mySumAmt As Object, myPrice As Object
         Dim myPriceType As Object, myProdRemark As Object
         Dim myDelMark As Object, myKPType As Object, myRemark As Object
@@ -47,11 +47,11 @@ Partial Public Class fmAP401
         ' Descending order makes the first row the latest saved date before pvDate. Only that row
         ' is read.
         mySQL = mySQL & " Order By ProdDate Desc "
-        myEvents = FitsDB.goFC.Execute(mySQL, 0)
-        If myEvents.EOF = False Then
-            firstDate = "" & myEvents.Item("ProdDate")
+        myRS = FitsDB.goFC.Execute(mySQL, 0)
+        If myRS.EOF = False Then
+            firstDate = "" & myRS.Item("ProdDate")
             If firstDate <> "" Then pDate = bmBase.CVDate(firstDate)
-            myEvents.Close()
+            myRS.Close()
         End If
 
         ' firstDate is both the date used to look up opening PCQty and the start of the range
@@ -246,11 +246,11 @@ Partial Public Class fmAP401
                         mySQL = mySQL & " WHERE OPDate = " & FitsDB.goFC.QuotDate(pvDate)
                         mySQL = mySQL & "   AND ItemName = " & bmBase.QuotStr(myItemName, False)
                         mySQL = mySQL & " GROUP BY PriceType ,Remark "
-                        myEvents = FitsDB.goFC.Execute(mySQL, 0)
-                        Do While myEvents.EOF = False
-                            myPriceType = "" & myEvents.Item("PriceType")
-                            myProdRemark = "" & myEvents.Item("Remark")
-                            mySumQty = bmBase.ValFS("" & myEvents.Item("SumQty"))
+                        myRS = FitsDB.goFC.Execute(mySQL, 0)
+                        Do While myRS.EOF = False
+                            myPriceType = "" & myRS.Item("PriceType")
+                            myProdRemark = "" & myRS.Item("Remark")
+                            mySumQty = bmBase.ValFS("" & myRS.Item("SumQty"))
                             ' Matching ignores letter case. PriceType values other than 1 to 5 are
                             ' ignored.
                             Select Case myPriceType
@@ -279,7 +279,7 @@ Partial Public Class fmAP401
                                 Case "5"        '其它
                                     myScrapStock = myScrapStock + mySumQty
                             End Select
-                            myEvents.MoveNext()
+                            myRS.MoveNext()
                         Loop
 
                         'ORDERI

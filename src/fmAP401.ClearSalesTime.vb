@@ -5,26 +5,26 @@ Partial Public Class fmAP401
     Private Sub cmdClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
           Handles cmdClear.Click
         Dim vSQL As String
-        Dim X As Integer
-        Dim i As Object
+        Dim vCount As Integer
+        Dim vProdDate As Object
 
         On Error GoTo ErrHandler
         Dim vMsg As String = ""
         Dim vTitle As String = ""
 
-        i = txtProdDate.Text
-        vMsg = _T("確定清除") & i
+        vProdDate = txtProdDate.Text
+        vMsg = _T("確定清除") & vProdDate
         vMsg = vMsg & _T("的生產日報表記錄嗎?")
         If frmSure.Sure(vMsg) Then
 
             Me.Cursor = Cursors.WaitCursor
 
             vSQL = "Delete From ProdRPT"
-            vSQL = vSQL & " Where ProdDate = " & goFC.QuotDate(i)
-            ' X is passed to Execute and logged below as the number of records removed.
-            Call goFC.Execute(vSQL, X)
+            vSQL = vSQL & " Where ProdDate = " & goFC.QuotDate(vProdDate)
+            ' vCount is passed to Execute and logged below as the number of records removed.
+            Call goFC.Execute(vSQL, vCount)
 
-            vMsg = _T("日期") & i & ", " & _T("資料清除筆數:") & X
+            vMsg = _T("日期") & vProdDate & ", " & _T("資料清除筆數:") & vCount
 
             Call WriteAPLog(App.EXEName, _T("生產資料清除"), vMsg)
             Call DisplblMsg(lblMsg, vMsg)
@@ -137,16 +137,16 @@ ErrHandler:
             ' under the same header.
             .AddTable(vCols, " ", vColsTitle, " ", Color.Yellow, True)
 
-            Dim vTmp As Decimal, vSaleTime As String
+            Dim vPCQty As Decimal, vSaleTime As String
             Do Until vRST.EOF
                 vItemName = vRST("ItemName") & ""
                 vRemark = vRST("Remark") & ""
 
                 ' Only rows with PCQty zero or less count as sold out. Items with stock left are
                 ' skipped.
-                vTmp = ValFS(vRST("PCQty") & "")
+                vPCQty = ValFS(vRST("PCQty") & "")
 
-                If vTmp > 0 Then
+                If vPCQty > 0 Then
                     GoTo NextItem
                 End If
 
@@ -212,16 +212,16 @@ ErrHandler:
         fgTemp.Rows = 0
 
 
-        Dim vSaleTime, vTmp
+        Dim vSaleTime, vPCQty
 
         Do Until pRST.EOF
             vItemName = pRST("ItemName") & ""
             vRemark = pRST("Remark") & ""
 
             ' Only rows with PCQty zero or less count as sold out.
-            vTmp = ValFS(pRST("PCQty") & "")
+            vPCQty = ValFS(pRST("PCQty") & "")
 
-            If vTmp > 0 Then
+            If vPCQty > 0 Then
                 GoTo NextItem
             End If
 
