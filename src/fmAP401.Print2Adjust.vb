@@ -5,7 +5,7 @@ Partial Public Class fmAP401
         On Error GoTo ErrHand
         Dim xFrm As frmPrint, xRS As FitsRS, gRS As FitsRS
         Dim sTmp As String = "", sFmt As String = ""
-        Dim vPrice, vPrdDate, vItemName, sPrtItemName, vFmt, vTitle
+        Dim vPrice, vPrdDate, vItemName, sPrtLine, vFmt, vTitle
         Dim iCnt
         Dim vQty, vTQty, vQtyAmt, vCantSaleAmt, vShelfQty, vCantSaleQty, vSaleQty, vShelfAmt, vGQty, vODQty, vSaleAmt, vGiftQty, vGiftAmt, vLossQty, vLossAmt, vSumDiscount
         Dim gQty, gQtyAmt, gTQty, gCantSaleAmt, gShelfQty, gDisQty, gDisAmt, gSaleQty, gShelfAmt, gODQty, gSaleAmt, gCantSaleQty, gGiftQty, gGiftAmt, gLossQty, gLossAmt
@@ -28,13 +28,13 @@ Partial Public Class fmAP401
             .FontBold = False
 
             .TextAlign = VSPrinter8Lib.TextAlignSettings.taJustBottom
-            sPrtItemName = _T("#生產日報表", "") & "#" & "#" & vPrdDate
-            xFrm.AddFGLine(sPrtItemName)
+            sPrtLine = _T("#生產日報表", "") & "#" & "#" & vPrdDate
+            xFrm.AddFGLine(sPrtLine)
             vFmt = ">600#<2000#>600#>800#>1#>800#>1200#>800#>1200#>1100#>1200#>1200#>1200#>800#>1200;"
             vTitle = _T("編號#品名#售價#產量#產量金額#不良#不良金額#上架#上架金額#當日銷售#銷售金額#贈送/試吃#贈/試金額#報廢#報廢金額;", "")
             .AddTable(vFmt, " ", vTitle, " ", Color.Yellow, " ")
-            sPrtItemName = vTitle
-            xFrm.AddFGLine(sPrtItemName)
+            sPrtLine = vTitle
+            xFrm.AddFGLine(sPrtLine)
             vSQL = "SELECT * "
             vSQL = vSQL & " FROM PRODRPT "
             vSQL = vSQL & " Where ProdDate = " & goFC.QuotDate(vPrdDate)
@@ -115,25 +115,25 @@ Partial Public Class fmAP401
                         gLossQty = gLossQty + vLossQty
                         gLossAmt = gLossAmt + vLossAmt
 
-                        sPrtItemName = iCnt & "#"
-                        sPrtItemName = sPrtItemName & vItemName & "#"
-                        sPrtItemName = sPrtItemName & vPrice & "#"
-                        sPrtItemName = sPrtItemName & vQty & "#"
-                        sPrtItemName = sPrtItemName & vQtyAmt & "#"
-                        sPrtItemName = sPrtItemName & vCantSaleQty & "#" '不良
-                        sPrtItemName = sPrtItemName & vCantSaleAmt & "#"
-                        sPrtItemName = sPrtItemName & vShelfQty & "#" '上架
-                        sPrtItemName = sPrtItemName & vShelfAmt & "#"
+                        sPrtLine = iCnt & "#"
+                        sPrtLine = sPrtLine & vItemName & "#"
+                        sPrtLine = sPrtLine & vPrice & "#"
+                        sPrtLine = sPrtLine & vQty & "#"
+                        sPrtLine = sPrtLine & vQtyAmt & "#"
+                        sPrtLine = sPrtLine & vCantSaleQty & "#" '不良
+                        sPrtLine = sPrtLine & vCantSaleAmt & "#"
+                        sPrtLine = sPrtLine & vShelfQty & "#" '上架
+                        sPrtLine = sPrtLine & vShelfAmt & "#"
                         ' The sales quantity comes after the shelf amount, matching the 當日銷售 column.
-                        sPrtItemName = sPrtItemName & vSaleQty & "#"
-                        sPrtItemName = sPrtItemName & vSaleAmt & "#"
-                        sPrtItemName = sPrtItemName & vGiftQty & "#" '贈送/試吃
-                        sPrtItemName = sPrtItemName & vGiftAmt & "#"
-                        sPrtItemName = sPrtItemName & vLossQty & "#" '報廢
-                        sPrtItemName = sPrtItemName & vLossAmt & ";"
+                        sPrtLine = sPrtLine & vSaleQty & "#"
+                        sPrtLine = sPrtLine & vSaleAmt & "#"
+                        sPrtLine = sPrtLine & vGiftQty & "#" '贈送/試吃
+                        sPrtLine = sPrtLine & vGiftAmt & "#"
+                        sPrtLine = sPrtLine & vLossQty & "#" '報廢
+                        sPrtLine = sPrtLine & vLossAmt & ";"
 
-                        .AddTable(vFmt, vTitle, sPrtItemName, Color.Yellow, " ", True)
-                        xFrm.AddFGLine(sPrtItemName)
+                        .AddTable(vFmt, vTitle, sPrtLine, Color.Yellow, " ", True)
+                        xFrm.AddFGLine(sPrtLine)
                     End If
 
                     xRS.MoveNext()
@@ -142,23 +142,23 @@ Partial Public Class fmAP401
             End If
             ' The totals row reuses the same 15-column layout. The price cell is left blank, and
             ' the second cell carries the printed-row count.
-            sPrtItemName = _T("合計", "") & "#"
-            sPrtItemName = sPrtItemName & iCnt & _T("筆", "") & "#"
-            sPrtItemName = sPrtItemName & "" & "#" '不印單價
-            sPrtItemName = sPrtItemName & gQty & "#"
-            sPrtItemName = sPrtItemName & gQtyAmt & "#"
-            sPrtItemName = sPrtItemName & gCantSaleQty & "#"
-            sPrtItemName = sPrtItemName & gCantSaleAmt & "#"
-            sPrtItemName = sPrtItemName & gShelfQty & "#"
-            sPrtItemName = sPrtItemName & gShelfAmt & "#"
-            sPrtItemName = sPrtItemName & gSaleQty & "#"
-            sPrtItemName = sPrtItemName & gSaleAmt & "#"
-            sPrtItemName = sPrtItemName & gGiftQty & "#"
-            sPrtItemName = sPrtItemName & gGiftAmt & "#"
-            sPrtItemName = sPrtItemName & gLossQty & "#"
-            sPrtItemName = sPrtItemName & gLossAmt & ";"
-            .AddTable(vFmt, vTitle, sPrtItemName, Color.Yellow, " ", True)
-            xFrm.AddFGLine(sPrtItemName)
+            sPrtLine = _T("合計", "") & "#"
+            sPrtLine = sPrtLine & iCnt & _T("筆", "") & "#"
+            sPrtLine = sPrtLine & "" & "#" '不印單價
+            sPrtLine = sPrtLine & gQty & "#"
+            sPrtLine = sPrtLine & gQtyAmt & "#"
+            sPrtLine = sPrtLine & gCantSaleQty & "#"
+            sPrtLine = sPrtLine & gCantSaleAmt & "#"
+            sPrtLine = sPrtLine & gShelfQty & "#"
+            sPrtLine = sPrtLine & gShelfAmt & "#"
+            sPrtLine = sPrtLine & gSaleQty & "#"
+            sPrtLine = sPrtLine & gSaleAmt & "#"
+            sPrtLine = sPrtLine & gGiftQty & "#"
+            sPrtLine = sPrtLine & gGiftAmt & "#"
+            sPrtLine = sPrtLine & gLossQty & "#"
+            sPrtLine = sPrtLine & gLossAmt & ";"
+            .AddTable(vFmt, vTitle, sPrtLine, Color.Yellow, " ", True)
+            xFrm.AddFGLine(sPrtLine)
             .EndDoc()
         End With
         Cursor = Cursors.Default
@@ -180,7 +180,7 @@ ErrHand:
         Dim xFrm As frmVSPBlank
         Dim sTmp As String, sFmt As String
         Dim sMsg As String
-        Dim sPrtItemName, sErrMsg As String
+        Dim sPrtLine, sErrMsg As String
         Dim vPrice, vAmount
         Dim vPrtTotalQty, vPrtTotalAmt, vAQty
         Dim vPrdDate, vItemName
@@ -235,18 +235,18 @@ ErrHand:
 
                     .TextAlign = VSPrinter8Lib.TextAlignSettings.taCenterBottom
                     .FontSize = 12
-                    sPrtItemName = gStoreID
-                    .Paragraph = sPrtItemName
-                    xFrm.AddFGLine(sPrtItemName)
+                    sPrtLine = gStoreID
+                    .Paragraph = sPrtLine
+                    xFrm.AddFGLine(sPrtLine)
 
                     .FontSize = 12
-                    sPrtItemName = _T("產品盤差統計表", "")
-                    .Paragraph = sPrtItemName
-                    xFrm.AddFGLine(sPrtItemName)
+                    sPrtLine = _T("產品盤差統計表", "")
+                    .Paragraph = sPrtLine
+                    xFrm.AddFGLine(sPrtLine)
 
-                    sPrtItemName = _T("庫存日期", "") & "：" & txtProdDate.Text
-                    .Paragraph = sPrtItemName
-                    xFrm.AddFGLine(sPrtItemName)
+                    sPrtLine = _T("庫存日期", "") & "：" & txtProdDate.Text
+                    .Paragraph = sPrtLine
+                    xFrm.AddFGLine(sPrtLine)
 
                     ' On pages wider than 5000, the table flows in two columns. Setting MarginTop
                     ' to the current position keeps the second column below the header lines.
@@ -274,22 +274,22 @@ ErrHand:
                         vPrtTotalQty = vPrtTotalQty + vAQty
                         vPrtTotalAmt = vPrtTotalAmt + vAmount
 
-                        sPrtItemName = vItemName & "|"
-                        sPrtItemName = sPrtItemName & vAQty & "|"
+                        sPrtLine = vItemName & "|"
+                        sPrtLine = sPrtLine & vAQty & "|"
                         ' Amounts use gAmtFmt, while quantities print unformatted.
-                        sPrtItemName = sPrtItemName & FormatFS(vAmount, gAmtFmt) & ";"
-                        .AddTable(sFmt, sTmp, sPrtItemName, Color.Yellow, " ", True)
-                        xFrm.AddFGLine(sPrtItemName)
+                        sPrtLine = sPrtLine & FormatFS(vAmount, gAmtFmt) & ";"
+                        .AddTable(sFmt, sTmp, sPrtLine, Color.Yellow, " ", True)
+                        xFrm.AddFGLine(sPrtLine)
 
                         xRS.MoveNext()
                     End While
 
 
-                    sPrtItemName = _T("總計", "") & "|"
-                    sPrtItemName = sPrtItemName & vPrtTotalQty & "|"
-                    sPrtItemName = sPrtItemName & FormatFS(vPrtTotalAmt, gAmtFmt) & ";"
-                    .AddTable(sFmt, sTmp, sPrtItemName, Color.Yellow, " ", True)
-                    xFrm.AddFGLine(sPrtItemName)
+                    sPrtLine = _T("總計", "") & "|"
+                    sPrtLine = sPrtLine & vPrtTotalQty & "|"
+                    sPrtLine = sPrtLine & FormatFS(vPrtTotalAmt, gAmtFmt) & ";"
+                    .AddTable(sFmt, sTmp, sPrtLine, Color.Yellow, " ", True)
+                    xFrm.AddFGLine(sPrtLine)
 
                     .EndDoc()
                 End With
