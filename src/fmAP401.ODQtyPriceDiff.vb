@@ -27,7 +27,7 @@ Partial Public Class fmAP401
         If oProdDate = "" Then
             sT = _T("請輸入本次生產日期", "")
             DisplblMsg(lblMsg, sT, 0)
-            GoTo ErrHandler1
+            GoTo ExitHandler
         End If
 
         vSQL = "Select * From ProdRpt "
@@ -38,7 +38,7 @@ Partial Public Class fmAP401
         If rs.EOF Then
             sT = _T("當日沒有下架數量", "")
             frmMsg.ShowMsg(sT, "", False)
-            GoTo ErrHandler1
+            GoTo ExitHandler
         End If
 
         frmV = New frmVSPBlank
@@ -50,7 +50,7 @@ Partial Public Class fmAP401
             frmV.vsp.Device = sPrinter
         End If
         ' The form stays disabled while the report builds. Every exit path runs through
-        ' ErrHandler1, which enables it again.
+        ' ExitHandler, which enables it again.
         Me.Enabled = False : Me.Cursor = Cursors.WaitCursor
         frmV.ResetPage(3, "")
         sFmt = "<2100#>600#>800;"
@@ -140,13 +140,13 @@ NextRecord:
         Me.Cursor = Cursors.Default
 
 ' A "no data" exit falls through into the same cleanup as an error.
-ErrHandler1:
+ExitHandler:
         On Error Resume Next
         Me.Enabled = True : Me.Cursor = Cursors.Default
         Exit Sub
 ErrHandler:
         ErrorProc("cmdPrintODQty_Click")
-        GoTo ErrHandler1
+        GoTo ExitHandler
         Resume Next
     End Sub
 
@@ -177,7 +177,7 @@ ErrHandler:
         If oProdDate = "" Then
             sT2 = _T("請輸入本次生產日期", "")
             DisplblMsg(lblMsg, sT2, 0)
-            GoTo ErrHandler1
+            GoTo ExitHandler
         End If
 
         vSQL = "Select * From ProdRpt "
@@ -187,7 +187,7 @@ ErrHandler:
         If rs.EOF Then
             sT = _T("當日未做生產日報表計算", "")
             frmMsg.ShowMsg(sT, "", False)
-            GoTo ErrHandler1
+            GoTo ExitHandler
         End If
         frmV = New frmVSPBlank
         sPrinter = GetSetting("AP7", "KP", "CPrinter")
@@ -325,13 +325,13 @@ ErrHandler:
         frmV.ShowDialog()
         Me.Cursor = Cursors.Default
 
-ErrHandler1:
+ExitHandler:
         On Error Resume Next
         Me.Enabled = True : Me.Cursor = Cursors.Default
         Exit Sub
 ErrHandler:
         ErrorProc("cmdPrintPriceDiffAmt_Click")
-        GoTo ErrHandler1
+        GoTo ExitHandler
         Resume Next
     End Sub
 
@@ -355,18 +355,18 @@ ErrHandler:
             ' Column 11, and any column not listed, skips recalculation and leaves the buttons
             ' unchanged.
             Case FGCOL_SaleAmt
-                GoTo ErrHandler1
+                GoTo ExitHandler
             Case FGCOL_TQty
                 CalcPCQtyAmt(fgEdit, e.Row)
                 CalcPCAmtTotal(fgEdit)
             Case Else
-                GoTo ErrHandler1
+                GoTo ExitHandler
         End Select
         ' Only a recalculating edit enables cmdAddNew and hides cmdPrint.
         cmdAddNew.Enabled = True
         cmdPrint.Visible = False
 
-ErrHandler1:
+ExitHandler:
         On Error Resume Next
         Exit Sub
 ErrHandler:
