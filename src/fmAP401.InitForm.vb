@@ -173,11 +173,11 @@ L1:
     Private Sub CalcPCAmtTotal(ByRef pFG As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
         '-----------------------------------------------
         On Error GoTo L1
-        Dim iPCAmtTotal As Decimal
+        Dim vPCAmtTotal As Decimal
         ' Row 0 is the header, so the sum runs from row 1 to the last row of column 13 only. For
         ' example, rows holding 100, 250 and 0 give 350, which is shown in gAmtFmt.
-        iPCAmtTotal = pFG.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, FGCOL_PCAmt, pFG.Rows - 1, FGCOL_PCAmt)
-        txtPCAmtTotal.Text = FormatFS(iPCAmtTotal, gAmtFmt)
+        vPCAmtTotal = pFG.Aggregate(C1.Win.C1FlexGrid.AggregateEnum.Sum, 1, FGCOL_PCAmt, pFG.Rows - 1, FGCOL_PCAmt)
+        txtPCAmtTotal.Text = FormatFS(vPCAmtTotal, gAmtFmt)
         Exit Sub
 L1:
         ErrorProc("fmBK0401_CalcPCAmtTotal")
