@@ -102,7 +102,6 @@ Partial Public Class fmAP401
         fgEdit.TabBehavior = 1
         ' Only header row 0 is centred across all columns.
         fgEdit.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpAlignment, 0, 0, 0, fgEdit.Cols - 1) = C1.Win.C1FlexGrid.TextAlignEnum.CenterCenter
-        fgEdit.ColHidden(FGCOL_PRODDate) = True
         fgEdit.ColFormat(FGCOL_PCAmt) = gAmtFmt
         ' Columns 0 and 1 stay fixed while scrolling. Column 0 is hidden, so only the item name
         ' shows.
