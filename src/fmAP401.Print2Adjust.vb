@@ -7,8 +7,8 @@ Partial Public Class fmAP401
         Dim sTmp As String = "", sFmt As String = ""
         Dim vPrice, vPrdDate, vItemName, sPrtLine, vFmt, vTitle
         Dim iCnt
-        Dim vQty, vTQty, vQtyAmt, vCantSaleAmt, vShelfQty, vCantSaleQty, vSaleQty, vShelfAmt, vGQty, vODQty, vSaleAmt, vGiftQty, vGiftAmt, vLossQty, vLossAmt, vSumDiscount
-        Dim gQty, gQtyAmt, gTQty, gCantSaleAmt, gShelfQty, gDisQty, gDisAmt, gSaleQty, gShelfAmt, gODQty, gSaleAmt, gCantSaleQty, gGiftQty, gGiftAmt, gLossQty, gLossAmt
+        Dim vQty, vTQty, vQtyAmt, vCantSaleAmt, vShelfQty, vCantSaleQty, vSaleQty, vShelfAmt, vGQty, vODQty, vSaleAmt, vGiftQty, vGiftAmt, vLossQty, vLossAmt
+        Dim gQty, gQtyAmt, gCantSaleAmt, gShelfQty, gSaleQty, gShelfAmt, gSaleAmt, gCantSaleQty, gGiftQty, gGiftAmt, gLossQty, gLossAmt
 
         Cursor = Cursors.WaitCursor
         xFrm = New frmPrint
@@ -51,14 +51,13 @@ Partial Public Class fmAP401
                 ' These are the grand totals. They are reset only here, so per-row values must be
                 ' added once per printed row.
                 gQty = 0 : gQtyAmt = 0 : gCantSaleQty = 0 : gCantSaleAmt = 0 : gShelfQty = 0 : gShelfAmt = 0 : gSaleQty = 0 : gSaleAmt = 0
-                gDisQty = 0 : gDisAmt = 0 : gTQty = 0 : gODQty = 0
 
                 While xRS.EOF = False
                     ' Reset per row, so an item with no PRODI defective rows keeps vCantSaleQty at
                     ' 0.
                     vQty = 0 : vQtyAmt = 0 : vCantSaleQty = 0 : vCantSaleAmt = 0 : vShelfQty = 0 : vShelfAmt = 0
                     vSaleQty = 0 : vSaleAmt = 0 : vTQty = 0 : vGQty = 0 : vGiftQty = 0 : vGiftAmt = 0
-                    vSumDiscount = 0 : vODQty = 0
+                    vODQty = 0
                     vItemName = "" & xRS.Item("ItemName")
                     vPrice = ValFS("" & xRS.Item("Price")) '售價
                     vQty = ValFS("" & xRS.Item("Qty")) '產量

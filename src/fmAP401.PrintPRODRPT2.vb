@@ -304,7 +304,6 @@ ErrHand:
 		Dim vType As Object
 		Dim vRemark As Object
 		Dim vPCQty As Object
-		Dim vAmt As Object
         Dim vSumPCQty As Object
 
 		
@@ -320,7 +319,6 @@ ErrHand:
 			vName = fgEdit(vRow, FGCOL_ItemName)
 			vODQty = ValFS(fgEdit(vRow, FGCOL_ODQty))
 			vPCQty = ValFS(fgEdit(vRow, FGCOL_PCQty))
-			vAmt = ValFS(fgEdit(vRow, FGCOL_PCAmt))
 			vSQL = "select Remark, ItemType From MenuItem "
 			vSQL = vSQL & " Where ItemName = " & QuotStr(vName, False)
 			vSQL = vSQL & "   And TypeNo < 900 "

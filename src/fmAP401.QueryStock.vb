@@ -95,7 +95,7 @@ ERR_PROC:
     Private Sub cmdDispItem_Click(sender As System.Object, e As System.EventArgs) Handles cmdDispItem.Click
         On Error GoTo ERR_PROC
         Dim vStr As String = "", vMB As String = ""
-        Dim vItemName, vGQty, vTQty, vSaleQty, vWPrice, vRemark, vPCQty, vSQty
+        Dim vGQty, vTQty, vSaleQty, vWPrice, vPCQty, vSQty
         Dim vis, vi
         Dim vHideQty
         ' An empty Tag means all rows are shown; each click switches between hiding and showing.

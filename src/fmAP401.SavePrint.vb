@@ -142,7 +142,7 @@ ErrHandler:
         Dim vSQL, vItemList As String, vPrintTitleNo As String = ""
         Dim vBBQty, vQty, vAdjustAmt, vGAmt, vTAmt, vSaleQty, vInQty, vPCQty, vOutQty, vGQty, vODQty, vTQty
         Dim vAdjustQty As Object
-        Dim vItemName, vODAmt, vSaleAmt, vPCAmt, vPrice, vBBAmt, vQtyAmt, vInAmt, vOutAmt
+        Dim vODAmt, vSaleAmt, vPCAmt, vPrice, vBBAmt, vQtyAmt, vInAmt, vOutAmt
         Dim vTotBBAmt, vTotQtyAmt, vTotInAmt, vTotOutAmt, vTotODAmt, vTotAdjustAmt, vTotGAmt, vTotTAmt, vTotSaleAmt, vTotPCAmt
         Dim vFmt, vPrintTitle1, vStr
         vItemList = pvItemList
@@ -188,7 +188,6 @@ ErrHandler:
             frm.AddFGLine(vStr)
             .AddTable(vFmt, "", vStr, "", Color.Yellow, False)
             Do While Not rs.EOF
-                vItemName = "" & rs("ItemName")
                 vPrice = ValFS("" & rs("Price"))
                 vBBQty = ValFS("" & rs("BBQty"))
                 vQty = ValFS("" & rs("Qty"))
